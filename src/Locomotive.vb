@@ -30,7 +30,7 @@ Public Class Locomotive
         ' The device is still needed for the list removal and the back-link, so it is cleared
         ' last.
         If Device IsNot Nothing Then
-            Layout.DeviceList.LocomotiveDeviceList.Remove(Device)
+            [Global].Layout.DeviceList.LocomotiveDeviceList.Remove(Device)
             Device.Locomotive = Nothing
             Device = Nothing
         End If

@@ -226,8 +226,8 @@ Public Class LocomotiveDevice
     ''' The simulation runs only with no link and with layout power on.
     ''' </summary>
     Public Overrides Sub UpdateSimulator(ByVal dt As Double)
-        If DataLink.IsConnected Then Exit Sub
-        If Not Layout.HasPower Then Exit Sub
+        If [Global].DataLink.IsConnected Then Exit Sub
+        If Not [Global].Layout.HasPower Then Exit Sub
         If Locomotive Is Nothing Then Exit Sub
         Locomotive.Update(dt)
     End Sub
@@ -241,7 +241,7 @@ Public Class LocomotiveDevice
         Dim data As Integer
         Dim index As Integer
 
-        If Not DataLink.IsConnected Then Exit Sub
+        If Not [Global].DataLink.IsConnected Then Exit Sub
 
         'query the command input data
         mTargetDirection = mMomentumFilter.OutputDirection
@@ -324,12 +324,12 @@ Public Class LocomotiveDevice
                 ' On a direction change, byte 15 goes first and the setpoint follows only if above
                 ' zero. Lights add 16, so step 5 with lights on sends 21, and the largest byte is
                 ' 14 + 16 = 30.
-                DataLink.SendCommand(CByte(15 + (mTargetLights * 16)), CByte(Address))
+                [Global].DataLink.SendCommand(CByte(15 + (mTargetLights * 16)), CByte(Address))
                 If mSetpoint > 0 Then
-                    DataLink.SendCommand(CByte(mSetpoint + (mTargetLights * 16)), CByte(Address))
+                    [Global].DataLink.SendCommand(CByte(mSetpoint + (mTargetLights * 16)), CByte(Address))
                 End If
             Else
-                DataLink.SendCommand(CByte(mSetpoint + (mTargetLights * 16)), CByte(Address))
+                [Global].DataLink.SendCommand(CByte(mSetpoint + (mTargetLights * 16)), CByte(Address))
             End If
 
         End If
@@ -350,7 +350,7 @@ Public Class LocomotiveDevice
             End If
             ' One bit per feature. With F1 and F3 on, data is 5 and the byte sent is 69.
             data = (mTargetF1 * 1) + (mTargetF2 * 2) + (mTargetF3 * 4) + (mTargetF4 * 8)
-            DataLink.SendCommand(CByte(64 + data), CByte(Address))
+            [Global].DataLink.SendCommand(CByte(64 + data), CByte(Address))
 
         End If
 

@@ -47,7 +47,7 @@ Public Class SensorDevice
     Public Overrides Sub UpdateSimulator(ByVal dt As Double)
 
         'dont update if connected to datalink
-        If DataLink.IsConnected Then Exit Sub
+        If [Global].DataLink.IsConnected Then Exit Sub
 
         'dont update if disconnected
         If mTrack Is Nothing Then Exit Sub

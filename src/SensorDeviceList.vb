@@ -141,11 +141,11 @@ NextDevice:
 
         For [module] = 1 To MAX_MODULE_NUMBER
             If Not mModuleActive([module]) Then GoTo NextModule
-            DataLink.SendCommand(CByte(DATALINK_CDH_RECVSEN7 + CInt([module])))
-            mModuleData([module]) = DataLink.RecvResponse
+            [Global].DataLink.SendCommand(CByte(DATALINK_CDH_RECVSEN7 + CInt([module])))
+            mModuleData([module]) = [Global].DataLink.RecvResponse
             ' If the link drops here, the remaining modules keep the 0 set by ClearSensorModules,
             ' so their sensors read inactive.
-            If Not DataLink.IsConnected Then Exit Sub
+            If Not [Global].DataLink.IsConnected Then Exit Sub
 NextModule:
         Next [module]
 
@@ -174,7 +174,7 @@ NextDevice:
     ''' sensor from its module's data.
     ''' </summary>
     Public Overrides Sub UpdateDataLink()
-        If Not DataLink.IsConnected Then Exit Sub
+        If Not [Global].DataLink.IsConnected Then Exit Sub
         ClearSensorModules()
         MarkActiveSensorModules()
         QueryActiveSensorModules()

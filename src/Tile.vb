@@ -305,10 +305,10 @@ Public Class Tile
         If mTrack.IsTurnout Then
           Dim t As Turnout = CType(mTrack, Turnout)
           If Not t.Device Is Nothing Then
-            Layout.DeviceList.TurnoutDeviceList.Remove(t.Device)
+            [Global].Layout.DeviceList.TurnoutDeviceList.Remove(t.Device)
           End If
         End If
-        Layout.TrackList.Remove(mTrack)
+        [Global].Layout.TrackList.Remove(mTrack)
         mTrack = Nothing
       End If
     End Sub
@@ -372,15 +372,15 @@ Public Class Tile
       mTrack.TileIndex = index
       mTrack.X = mCoord.X
       mTrack.Y = mCoord.Y
-      Layout.TrackList.Add(mTrack)
+      [Global].Layout.TrackList.Add(mTrack)
       If mTrack.IsTurnout Then
         Dim t As Turnout = CType(mTrack, Turnout)
         ' Each new turnout gets its own device, linked both ways, with an address not already in
         ' use.
         t.Device = New TurnoutDevice
         t.Device.Turnout = t
-        t.Device.Address = Layout.DeviceList.AccessoryDeviceList.FindUnusedAddress
-        Layout.DeviceList.TurnoutDeviceList.Add(t.Device)
+        t.Device.Address = [Global].Layout.DeviceList.AccessoryDeviceList.FindUnusedAddress
+        [Global].Layout.DeviceList.TurnoutDeviceList.Add(t.Device)
       End If
     End Sub
 #End Region

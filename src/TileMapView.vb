@@ -1467,7 +1467,8 @@ Public Class TileMapView
 
     Private Sub TileMapView_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         If (mTileMap Is Nothing) Then Return
-        NormalPaint(e.Graphics, e.ClipRectangle)
+        ' Mono can hand a clip rectangle that starts above or left of the control.
+        NormalPaint(e.Graphics, Rectangle.Intersect(e.ClipRectangle, Me.ClientRectangle))
     End Sub
 
     Private Sub UpdateLayout()

@@ -173,7 +173,7 @@ Public class TimeTable
     ' Locomotives are switched off even when the clock was already stopped.
     InternalStopClock()
     ' Now need to switch off all trains
-    For Each aDevice As LocomotiveDevice In Layout.DeviceList.LocomotiveDeviceList
+    For Each aDevice As LocomotiveDevice In [Global].Layout.DeviceList.LocomotiveDeviceList
       aDevice.OnStop()
     Next
   End Sub

@@ -524,8 +524,8 @@ Public MustInherit Class Track
         If CanAddSensor() Then
             Sensor = New SensorDevice
             Sensor.Track = Me
-            Sensor.Address = Global.Layout.DeviceList.SensorDeviceList.FindUnusedAddress()
-            Global.Layout.DeviceList.SensorDeviceList.Add(Sensor)
+            Sensor.Address = [Global].Layout.DeviceList.SensorDeviceList.FindUnusedAddress()
+            [Global].Layout.DeviceList.SensorDeviceList.Add(Sensor)
         End If
     End Sub
 
@@ -534,7 +534,7 @@ Public MustInherit Class Track
     ''' </summary>
     Public Sub RemoveSensor()
         If HasSensor Then
-            Global.Layout.DeviceList.SensorDeviceList.Remove(Sensor)
+            [Global].Layout.DeviceList.SensorDeviceList.Remove(Sensor)
             Sensor.Track = Nothing
             Sensor = Nothing
         End If

@@ -74,7 +74,7 @@ Public Class TurnoutDevice
 
     Public Overrides Sub UpdateDataLink()
 
-        If Not DataLink.IsConnected Then Exit Sub
+        If Not [Global].DataLink.IsConnected Then Exit Sub
 
         mTargetState = mState
 
@@ -89,17 +89,17 @@ Public Class TurnoutDevice
                     End If
                     ' 33 goes with straight and 34 with curved, both to this address. Byte 32 is
                     ' then sent without an address to release both solenoids.
-                    DataLink.SendCommand(CByte(33), Address)
+                    [Global].DataLink.SendCommand(CByte(33), Address)
                     System.Threading.Thread.Sleep(mSolenoidDelay)
                 Case STATE_ENUM.CURVED
                     If DebugDataLinkVerbose Then
                         Console.WriteLine("Turnout {0} Curved", Address)
                     End If
-                    DataLink.SendCommand(CByte(34), Address)
+                    [Global].DataLink.SendCommand(CByte(34), Address)
                     System.Threading.Thread.Sleep(mSolenoidDelay)
             End Select
             'kill both solenoids
-            DataLink.SendCommand(CByte(32))
+            [Global].DataLink.SendCommand(CByte(32))
             'wait for the solenoids to recharge
             System.Threading.Thread.Sleep(mRechargeDelay)
             'remember what we sent
