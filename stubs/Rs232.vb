@@ -15,7 +15,10 @@ Public Class Rs232
     End Enum
 
     Private Shared ReadOnly mEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
+    ' Reading and writing use a stream each, since the reader thread blocks in Read while
+    ' DataLink writes.
     Private mStream As FileStream
+    Private mReadStream As FileStream
     ' Filled by the reader thread; Open empties it, so a reader left over from an earlier open
     ' still hands its bytes to the current one.
     Private ReadOnly mReceived As New System.Collections.Generic.Queue(Of Byte)
@@ -42,8 +45,9 @@ Public Class Rs232
         SyncLock mReceived
             mReceived.Clear()
         End SyncLock
-        Dim stream As New FileStream("COM" & port.ToString, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, bufferSize)
-        mStream = stream
+        mStream = New FileStream("COM" & port.ToString, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, bufferSize)
+        Dim stream As New FileStream("COM" & port.ToString, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, bufferSize)
+        mReadStream = stream
         Dim reader As New Thread(Sub() ReadLoop(stream))
         reader.IsBackground = True
         reader.Start()
@@ -99,6 +103,7 @@ Public Class Rs232
         If mStream Is Nothing Then Exit Sub
         Try
             mStream.Close()
+            mReadStream.Close()
         Catch ex As Exception
         End Try
         mStream = Nothing

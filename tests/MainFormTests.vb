@@ -1,0 +1,14 @@
+<Collection("Program")>
+Public Class MainFormTests
+    Private ReadOnly P As ProgramFixture
+
+    Public Sub New(ByVal fixture As ProgramFixture)
+        P = fixture
+    End Sub
+
+    <Fact>
+    Public Sub StartsWithUntitledLayoutInDesignMode()
+        P.NewLayout()
+        Assert.Equal("Train Trek Layout Simulation [Simulator] [Design] - Untitled", P.Ui(Function() P.Form.Text))
+    End Sub
+End Class
