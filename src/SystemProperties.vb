@@ -4,6 +4,15 @@
 ''' </summary>
 Public Class SystemProperties
 
+    'constructor
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     'form load
     Private Sub SystemProperties_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         NumericUpDownSerialPort.Value = [Global].SerialPort

@@ -9,6 +9,7 @@ Public Class MainFormTests
     <Fact>
     Public Sub StartsWithUntitledLayoutInDesignMode()
         P.NewLayout()
+        P.Command("UpdateAll")
         Assert.Equal("Train Trek Layout Simulation [Simulator] [Design] - Untitled", P.Ui(Function() P.Form.Text))
     End Sub
 End Class

@@ -12,8 +12,8 @@ Public Class ProgramFixture
 
     Public Sub New()
         ' The README starts the program from its own folder.
-        Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(MainForm).Assembly.Location)
-        Dim ui As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(GetType(MainForm).Assembly.Location))
+        Environment.CurrentDirectory = IO.Path.GetDirectoryName(New Uri(GetType(MainForm).Assembly.CodeBase).LocalPath)
+        Dim ui As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(New Uri(GetType(MainForm).Assembly.CodeBase).LocalPath))
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
         ui.Start()
@@ -70,14 +70,63 @@ Public Class ProgramFixture
         Ui(Sub() Application.DoEvents())
     End Sub
 
+    Public ReadOnly Property View As TileMapView
+        Get
+            Return Form.mTileMapView
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Sends a mouse event (Down, Move or Up) to the map view at the centre of a tile.
+    ''' </summary>
+    Public Sub Mouse(ByVal kind As String, ByVal button As MouseButtons, ByVal tile As Point)
+        Dim handler As MethodInfo = GetType(TileMapView).GetMethod("TileMapView_Mouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Ui(Sub()
+               Dim p As Point = View.TileCoordinateToCartesian(tile)
+               handler.Invoke(View, New Object() {View, New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)})
+           End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Picks a tool (OnToolsTrack, ...) and drags it with the left button from one tile to another.
+    ''' </summary>
+    Public Sub Drag(ByVal tool As String, ByVal a As Point, ByVal b As Point)
+        Command("OnTools" & tool)
+        Mouse("Down", MouseButtons.Left, a)
+        Mouse("Move", MouseButtons.Left, b)
+        Mouse("Up", MouseButtons.Left, b)
+    End Sub
+
+    ''' <summary>
+    ''' Right-clicks a tile, which marks it for the map's context menu, then runs a menu action.
+    ''' </summary>
+    Public Sub RightClick(ByVal tile As Point, ByVal action As Action(Of TileMapView))
+        Mouse("Down", MouseButtons.Right, tile)
+        Mouse("Up", MouseButtons.Right, tile)
+        Ui(Sub() action(View))
+    End Sub
+
+    ''' <summary>
+    ''' Waits for a dialog with this title to open, and returns it.
+    ''' </summary>
+    Public Function WaitForDialog(ByVal title As String) As Form
+        Dim found As Form = Nothing
+        WaitUntil(Function()
+                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                          If f.Visible AndAlso f.Text = title Then found = f
+                      Next
+                      Return found IsNot Nothing
+                  End Function)
+        Return found
+    End Function
+
     ''' <summary>
     ''' Starts a new untitled layout with nothing to save.
     ''' </summary>
     Public Sub NewLayout()
-        Ui(Sub()
-               If [Global].Layout.HasPower Then [Global].Layout.PowerOff()
-               [Global].Layout.Dirty = False
-           End Sub)
+        If [Global].DataLink.IsConnected Then Command("OnSystemDisconnect")
+        If [Global].Layout.HasPower Then Command("OnSystemPowerOff")
+        Ui(Sub() [Global].Layout.Dirty = False)
         Command("OnFileNew")
     End Sub
 End Class
