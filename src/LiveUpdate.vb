@@ -258,7 +258,8 @@ Public Class LiveUpdate
         Dim response As HttpWebResponse = Nothing
         Dim reader As StreamReader
 
-        ' get latest version
+        ' get latest version; a failed check leaves no version from an earlier one
+        m_latestVersion = New Version
         Try
             m_urlPath = URL_PATH_1
             Console.WriteLine("Checking latest version at " + m_urlPath + " ...")
@@ -332,8 +333,8 @@ Public Class LiveUpdate
 
     Private Sub SearchThread()
         Try
-            ' enter searching state
-            EnterSearchingState()
+            ' enter searching state (the form's controls are changed on the UI thread only)
+            BeginInvoke(New MethodInvoker(AddressOf EnterSearchingState))
 
             ' get the current version
             GetCurrentVersion()
@@ -360,20 +361,20 @@ Public Class LiveUpdate
 
             ' test if update is needed
             If isUpdateNeeded Then
-                EnterLocatedState()
+                BeginInvoke(New MethodInvoker(AddressOf EnterLocatedState))
             Else
-                EnterNoUpdateState()
+                BeginInvoke(New MethodInvoker(AddressOf EnterNoUpdateState))
             End If
         Catch ex As Exception
             Console.WriteLine(ex.Message)
-            EnterFailureState()
+            BeginInvoke(New MethodInvoker(AddressOf EnterFailureState))
         End Try
     End Sub
 
     Private Sub DownloadThread()
         ' make sure there is a URL path
         If m_urlPath Is Nothing Then
-            EnterFailureState()
+            BeginInvoke(New MethodInvoker(AddressOf EnterFailureState))
             Return
         End If
 
@@ -388,11 +389,10 @@ Public Class LiveUpdate
         Try
             ' initialize 
             numBytesSoFar = 0
-            ProgressBarDownload.Value = 0
-            LabelDownloaded.Text = numBytesSoFar.ToString + " of " + m_latestVersion.FileSize.ToString + " bytes"
+            BeginInvoke(New MethodInvoker(Sub() ShowProgress(0)))
 
             ' enter downloading state
-            EnterDownloadingState()
+            BeginInvoke(New MethodInvoker(AddressOf EnterDownloadingState))
 
             ' retrieve latest version 
             Console.WriteLine("Downloading latest version from " + m_urlPath + " ...")
@@ -409,8 +409,8 @@ Public Class LiveUpdate
                 bytes = reader.ReadBytes(1024)
                 writer.Write(bytes)
                 numBytesSoFar += bytes.Length
-                ProgressBarDownload.Value = CInt(100 * numBytesSoFar / m_latestVersion.FileSize)
-                LabelDownloaded.Text = numBytesSoFar.ToString + " of " + m_latestVersion.FileSize.ToString + " bytes"
+                Dim soFar As Integer = numBytesSoFar
+                BeginInvoke(New MethodInvoker(Sub() ShowProgress(soFar)))
             Loop While bytes.Length <> 0 ' until end of read
 
             ' close streams
@@ -418,11 +418,16 @@ Public Class LiveUpdate
             reader.Close()
 
             ' enter complete state
-            EnterCompleteState()
+            BeginInvoke(New MethodInvoker(AddressOf EnterCompleteState))
         Catch ex As Exception
             Console.WriteLine(ex.Message)
-            EnterFailureState()
+            BeginInvoke(New MethodInvoker(AddressOf EnterFailureState))
         End Try
+    End Sub
+
+    Private Sub ShowProgress(ByVal numBytesSoFar As Integer)
+        ProgressBarDownload.Value = CInt(100 * numBytesSoFar / m_latestVersion.FileSize)
+        LabelDownloaded.Text = numBytesSoFar.ToString + " of " + m_latestVersion.FileSize.ToString + " bytes"
     End Sub
 
     Private Sub KillThread()
