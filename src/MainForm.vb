@@ -167,6 +167,13 @@ Public Class MainForm
         Return True
     End Function
 
+    'Refresh repaints the map view too: under Mono a form's refresh reaches only its direct
+    'children, and the view sits inside Panel1
+    Public Overrides Sub Refresh()
+        MyBase.Refresh()
+        mTileMapView.Refresh()
+    End Sub
+
     'update all menu items, toolsbars, statusbar items, titlebars, ect
     'Provided that the main program doesn't crash everything should always be consistant
     Private Sub UpdateAll()
