@@ -63,6 +63,59 @@ Public Class ProgramFixture
     End Sub
 
     ''' <summary>
+    ''' Starts a command handler that opens a modal dialog, without waiting for it to return.
+    ''' </summary>
+    Public Sub CommandAsync(ByVal name As String, ParamArray args As Object())
+        Dim method As MethodInfo = GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        Form.BeginInvoke(New MethodInvoker(Sub() method.Invoke(Form, args)))
+    End Sub
+
+    ''' <summary>
+    ''' Waits for an open form that the condition picks, and returns it.
+    ''' </summary>
+    Public Shared Function WaitForForm(ByVal condition As Func(Of Form, Boolean)) As Form
+        Dim found As Form = Nothing
+        WaitUntil(Function()
+                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                          If f.Visible AndAlso condition(f) Then found = f
+                      Next
+                      Return found IsNot Nothing
+                  End Function)
+        Return found
+    End Function
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) (New Control() {c}).Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>
+    ''' Answers the message box that is open by clicking its button with this text, and returns
+    ''' the box's message.
+    ''' </summary>
+    Public Function AnswerMessage(ByVal button As String) As String
+        Dim box As Form = WaitForForm(Function(f) f.GetType().Name.Contains("MessageBox"))
+        Dim message As String = Nothing
+        Ui(Sub()
+               ' Mono's message box draws its text itself, so it is read from the box's fields.
+               message = String.Join(" ", box.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(box))))
+               AllControls(box).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+           End Sub)
+        Return message
+    End Function
+
+    ''' <summary>
+    ''' Answers the open file dialog with a path, as a user types it and presses the dialog's
+    ''' accept button.
+    ''' </summary>
+    Public Sub AnswerFileDialog(ByVal path As String)
+        Dim dialog As Form = WaitForForm(Function(f) f.GetType().Name = "DialogForm")
+        Ui(Sub()
+               AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+               CType(dialog.AcceptButton, Button).PerformClick()
+           End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Lets the UI thread handle its pending messages and timers for a while.
     ''' </summary>
     Public Sub Pump(ByVal milliseconds As Integer)
@@ -86,6 +139,45 @@ Public Class ProgramFixture
                handler.Invoke(View, New Object() {View, New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)})
            End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Sends a mouse event without waiting, for a tool that opens a dialog.
+    ''' </summary>
+    Public Sub MouseAsync(ByVal kind As String, ByVal button As MouseButtons, ByVal tile As Point)
+        Dim handler As MethodInfo = GetType(TileMapView).GetMethod("TileMapView_Mouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim p As Point = Ui(Function() View.TileCoordinateToCartesian(tile))
+        Dim args As New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)
+        Form.BeginInvoke(New MethodInvoker(Sub() handler.Invoke(View, New Object() {View, args})))
+    End Sub
+
+    ''' <summary>
+    ''' Right-clicks a tile, then starts a menu action that opens a dialog, without waiting.
+    ''' </summary>
+    Public Sub RightClickAsync(ByVal tile As Point, ByVal action As Action(Of TileMapView))
+        Mouse("Down", MouseButtons.Right, tile)
+        Mouse("Up", MouseButtons.Right, tile)
+        Form.BeginInvoke(New MethodInvoker(Sub() action(View)))
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a button of the main toolbar, by its place in TOOLBAR_BUTTONS.
+    ''' </summary>
+    Public Sub ToolbarClick(ByVal button As MainForm.TOOLBAR_BUTTONS)
+        Dim handler As MethodInfo = GetType(MainForm).GetMethod("ToolBar1_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Ui(Sub() handler.Invoke(Form, New Object() {Form.ToolBar1, New ToolBarButtonClickEventArgs(Form.ToolBar1.Buttons(button))}))
+    End Sub
+
+    ''' <summary>
+    ''' Calls a private event handler of a form on the UI thread, as its control does.
+    ''' </summary>
+    Public Sub Handler(ByVal target As Object, ByVal name As String)
+        Dim method As MethodInfo = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Ui(Sub() method.Invoke(target, New Object() {target, EventArgs.Empty}))
+    End Sub
+
+    Public Function TileAt(ByVal x As Integer, ByVal y As Integer) As Tile
+        Return Ui(Function() Tile.mTileMap.GetTile(x, y))
+    End Function
 
     ''' <summary>
     ''' Picks a tool (OnToolsTrack, ...) and drags it with the left button from one tile to another.
