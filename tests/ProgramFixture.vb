@@ -8,19 +8,34 @@ Imports System.Threading
 ''' sheets from.
 ''' </summary>
 Public Class ProgramFixture
+    Implements IDisposable
+
     Public ReadOnly Form As MainForm
+    Private ReadOnly mUi As Thread
 
     Public Sub New()
         ' The README starts the program from its own folder.
         Environment.CurrentDirectory = IO.Path.GetDirectoryName(New Uri(GetType(MainForm).Assembly.CodeBase).LocalPath)
-        Dim ui As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(New Uri(GetType(MainForm).Assembly.CodeBase).LocalPath))
-        ui.SetApartmentState(ApartmentState.STA)
-        ui.IsBackground = True
-        ui.Start()
+        mUi = New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(New Uri(GetType(MainForm).Assembly.CodeBase).LocalPath))
+        mUi.SetApartmentState(ApartmentState.STA)
+        mUi.IsBackground = True
+        mUi.Start()
         Dim trial As TrialScreen = WaitFor(Of TrialScreen)()
         trial.Invoke(Sub() trial.ButtonTry.PerformClick())
         Form = WaitFor(Of MainForm)()
         WaitUntil(Function() Tile.mTileMap IsNot Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the main window with nothing to save, so the program's Main returns before the
+    ''' test domain unloads.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui(Sub()
+               [Global].Layout.Dirty = False
+               Form.Close()
+           End Sub)
+        mUi.Join(10000)
     End Sub
 
     Public Shared Function WaitFor(Of T As Form)() As T
