@@ -40,11 +40,23 @@ Public Class TimeTableWindowTests
         InsertEvent("00:00:01", "First")
         Assert.Equal(New String() {"00:00:01 Idle First", "00:00:02 Idle Second"}, Rows())
 
+        ' Event > Properties edits the focused event.
+        P.Ui(Sub()
+                 Window.mEvents.Items(0).Focused = True
+                 Window.BeginInvoke(New MethodInvoker(Sub() Window.mMainMenuEventProperties.PerformClick()))
+             End Sub)
+        Dim dialog As TimeTableEventProperties = ProgramFixture.WaitFor(Of TimeTableEventProperties)()
+        P.Ui(Sub()
+                 dialog.mDescription.Text = "Early"
+                 dialog.mOK.PerformClick()
+             End Sub)
+        ProgramFixture.WaitUntil(Function() Rows()(0) = "00:00:01 Idle Early")
+
         P.Ui(Sub()
                  Window.mEvents.Items(1).Focused = True
                  Window.mMainMenuEventDelete.PerformClick()
              End Sub)
-        Assert.Equal(New String() {"00:00:01 Idle First"}, Rows())
+        Assert.Equal(New String() {"00:00:01 Idle Early"}, Rows())
         P.Ui(Sub() Window.MenuItemEventUndo.PerformClick())
         Assert.Equal(2, Rows().Length)
         P.Ui(Sub() Window.MenuItemEventRedo.PerformClick())
@@ -53,7 +65,7 @@ Public Class TimeTableWindowTests
         P.Command("OnSystemPowerOn")
         P.Ui(Sub() Window.mMainMenuClockStart.PerformClick())
         Assert.Equal("Running", P.Ui(Function() Window.mStatePanel.Text))
-        ProgramFixture.WaitUntil(Function() Rows()(0) = "00:00:01 Complete First" OrElse P.Ui(Function() Window.mTimePanel.Text) = "00:00:01")
+        ProgramFixture.WaitUntil(Function() Rows()(0) = "00:00:01 Complete Early" OrElse P.Ui(Function() Window.mTimePanel.Text) = "00:00:01")
         P.Ui(Sub() Window.mMainMenuClockStop.PerformClick())
         Assert.Equal("Stopped", P.Ui(Function() Window.mStatePanel.Text))
         Assert.Equal("00:00:00", P.Ui(Function() Window.mTimePanel.Text))
