@@ -55,10 +55,7 @@ Public Class MapTests
 
     <Fact>
     Public Sub PropertiesDialogsChangeWhatIsSaved()
-        P.NewLayout()
-        P.Drag("Track", New Point(4, 10), New Point(14, 10))
-        P.Drag("Track", New Point(10, 10), New Point(13, 13))
-        P.Command("OnToolsPointer")
+        P.LayTurnout()
         P.RightClick(New Point(6, 10), Sub(v) v.OnInsertLocomotive())
         P.RightClick(New Point(8, 10), Sub(v) v.OnInsertSensor())
 

@@ -228,6 +228,17 @@ Public Class ProgramFixture
     End Function
 
     ''' <summary>
+    ''' A new layout with a line of track from (4, 10) to (14, 10) and a branch at (10, 10),
+    ''' which makes a turnout there; the pointer tool is picked.
+    ''' </summary>
+    Public Sub LayTurnout()
+        NewLayout()
+        Drag("Track", New Point(4, 10), New Point(14, 10))
+        Drag("Track", New Point(10, 10), New Point(13, 13))
+        Command("OnToolsPointer")
+    End Sub
+
+    ''' <summary>
     ''' Starts a new untitled layout with nothing to save.
     ''' </summary>
     Public Sub NewLayout()

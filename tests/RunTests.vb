@@ -74,10 +74,7 @@ Public Class RunTests
 
     <Fact>
     Public Sub RunMenuTogglesTurnoutAndAccessoryAndUncouplesCars()
-        P.NewLayout()
-        P.Drag("Track", New Point(4, 10), New Point(14, 10))
-        P.Drag("Track", New Point(10, 10), New Point(13, 13))
-        P.Command("OnToolsPointer")
+        P.LayTurnout()
         P.RightClick(New Point(6, 10), Sub(v) v.OnInsertLocomotive())
         P.RightClick(New Point(7, 10), Sub(v) v.OnInsertBoxcar())
         P.RightClick(New Point(6, 14), Sub(v) v.MenuItemInsertAccessory.PerformClick())

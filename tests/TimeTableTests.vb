@@ -20,9 +20,7 @@ Public Class TimeTableTests
     ''' A straight line with a diagonal branch makes a turnout; a locomotive stands on the line.
     ''' </summary>
     Private Sub LayTurnoutAndLocomotive()
-        P.NewLayout()
-        P.Drag("Track", New Point(4, 10), New Point(16, 10))
-        P.Drag("Track", New Point(10, 10), New Point(14, 14))
+        P.LayTurnout()
         P.RightClick(New Point(6, 10), Sub(v) v.OnInsertLocomotive())
         Assert.Equal(1, [Global].Layout.DeviceList.TurnoutDeviceList.Count)
         Assert.Equal(1, [Global].Layout.DeviceList.LocomotiveDeviceList.Count)
