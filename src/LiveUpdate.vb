@@ -389,7 +389,7 @@ Public Class LiveUpdate
         Try
             ' initialize 
             numBytesSoFar = 0
-            BeginInvoke(New MethodInvoker(Sub() ShowProgress(0)))
+            Invoke(New MethodInvoker(Sub() ShowProgress(0)))
 
             ' enter downloading state
             BeginInvoke(New MethodInvoker(AddressOf EnterDownloadingState))
@@ -409,8 +409,8 @@ Public Class LiveUpdate
                 bytes = reader.ReadBytes(1024)
                 writer.Write(bytes)
                 numBytesSoFar += bytes.Length
-                Dim soFar As Integer = numBytesSoFar
-                BeginInvoke(New MethodInvoker(Sub() ShowProgress(soFar)))
+                ' Invoke waits, so a progress value the bar refuses still ends in the failure page.
+                Invoke(New MethodInvoker(Sub() ShowProgress(numBytesSoFar)))
             Loop While bytes.Length <> 0 ' until end of read
 
             ' close streams
