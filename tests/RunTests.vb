@@ -104,4 +104,26 @@ Public Class RunTests
         Assert.Null(loco.RearCoupler.RemoteCoupler)
         P.Command("OnSystemPowerOff")
     End Sub
+
+    <Fact>
+    Public Sub TrainTakesTheTurnoutAsSet()
+        For Each curved As Boolean In {False, True}
+            P.LayTurnout()
+            P.RightClick(New Point(6, 10), Sub(v) v.OnInsertLocomotive())
+            Dim device As LocomotiveDevice = [Global].Layout.DeviceList.LocomotiveDeviceList(0)
+            Dim start As Point = P.Ui(Function() device.Locomotive.GetCartesian())
+            P.Command("OnSystemPowerOn")
+            P.Ui(Sub()
+                     If curved Then [Global].Layout.DeviceList.TurnoutDeviceList(0).OnCurved()
+                     device.InertiaEnabled = False
+                     device.OnForward(14)
+                 End Sub)
+            ProgramFixture.WaitUntil(Function() P.Ui(Function() device.Locomotive.GetCartesian()) <> start)
+            If P.Ui(Function() device.Locomotive.GetCartesian()).X < start.X Then P.Ui(Sub() device.OnToggleDirection())
+            ' Past the turnout at (10, 10): on along the line, or down the branch towards (13, 13).
+            ProgramFixture.WaitUntil(Function() P.Ui(Function() device.Locomotive.GetCartesian()).X > P.Ui(Function() P.View.TileCoordinateToCartesian(New Point(11, 10))).X)
+            Assert.Equal(curved, P.Ui(Function() device.Locomotive.GetCartesian()).Y > start.Y)
+            P.Command("OnSystemPowerOff")
+        Next
+    End Sub
 End Class
