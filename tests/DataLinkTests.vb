@@ -86,8 +86,7 @@ Public Class DataLinkTests
         P.Ui(Sub() [Global].SerialPort = 9)
         Try
             P.Command("OnSystemConnect")
-            Dim message As Form = P.WaitForDialog("Train Trek Layout Simulation")
-            P.Ui(Sub() message.Close())
+            Assert.Contains("Datalink faulted on COM9.", P.AnswerMessage("OK"))
             ProgramFixture.WaitUntil(Function() Not [Global].DataLink.IsConnected)
             P.Pump(300)
             Assert.Equal("Simulator", P.Ui(Function() P.Form.mStatusBarPanelLink.Text))

@@ -39,14 +39,7 @@ Public Class ProgramFixture
     End Sub
 
     Public Shared Function WaitFor(Of T As Form)() As T
-        Dim found As T = Nothing
-        WaitUntil(Function()
-                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                          If TypeOf f Is T AndAlso f.IsHandleCreated Then found = CType(f, T)
-                      Next
-                      Return found IsNot Nothing
-                  End Function)
-        Return found
+        Return CType(WaitForForm(Function(f) TypeOf f Is T AndAlso f.IsHandleCreated), T)
     End Function
 
     Public Shared Sub WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
@@ -73,17 +66,20 @@ Public Class ProgramFixture
     ''' on the UI thread, as its menu item or toolbar button does.
     ''' </summary>
     Public Sub Command(ByVal name As String, ParamArray args As Object())
-        Dim method As MethodInfo = GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Ui(Sub() method.Invoke(Form, args))
+        Ui(CommandCall(name, args))
     End Sub
 
     ''' <summary>
     ''' Starts a command handler that opens a modal dialog, without waiting for it to return.
     ''' </summary>
     Public Sub CommandAsync(ByVal name As String, ParamArray args As Object())
-        Dim method As MethodInfo = GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Form.BeginInvoke(New MethodInvoker(Sub() method.Invoke(Form, args)))
+        Form.BeginInvoke(CommandCall(name, args))
     End Sub
+
+    Private Function CommandCall(ByVal name As String, ByVal args As Object()) As Action
+        Dim method As MethodInfo = GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        Return Sub() method.Invoke(Form, args)
+    End Function
 
     ''' <summary>
     ''' Waits for an open form that the condition picks, and returns it.
@@ -148,22 +144,23 @@ Public Class ProgramFixture
     ''' Sends a mouse event (Down, Move or Up) to the map view at the centre of a tile.
     ''' </summary>
     Public Sub Mouse(ByVal kind As String, ByVal button As MouseButtons, ByVal tile As Point)
-        Dim handler As MethodInfo = GetType(TileMapView).GetMethod("TileMapView_Mouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance)
-        Ui(Sub()
-               Dim p As Point = View.TileCoordinateToCartesian(tile)
-               handler.Invoke(View, New Object() {View, New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)})
-           End Sub)
+        Ui(MouseCall(kind, button, tile))
     End Sub
 
     ''' <summary>
     ''' Sends a mouse event without waiting, for a tool that opens a dialog.
     ''' </summary>
     Public Sub MouseAsync(ByVal kind As String, ByVal button As MouseButtons, ByVal tile As Point)
-        Dim handler As MethodInfo = GetType(TileMapView).GetMethod("TileMapView_Mouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim p As Point = Ui(Function() View.TileCoordinateToCartesian(tile))
-        Dim args As New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)
-        Form.BeginInvoke(New MethodInvoker(Sub() handler.Invoke(View, New Object() {View, args})))
+        Form.BeginInvoke(MouseCall(kind, button, tile))
     End Sub
+
+    Private Function MouseCall(ByVal kind As String, ByVal button As MouseButtons, ByVal tile As Point) As Action
+        Dim handler As MethodInfo = GetType(TileMapView).GetMethod("TileMapView_Mouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return Sub()
+                   Dim p As Point = View.TileCoordinateToCartesian(tile)
+                   handler.Invoke(View, New Object() {View, New MouseEventArgs(button, 1, p.X - View.mHScroll.Value, p.Y - View.mVScroll.Value, 0)})
+               End Sub
+    End Function
 
     ''' <summary>
     ''' Right-clicks a tile, then starts a menu action that opens a dialog, without waiting.
@@ -212,20 +209,6 @@ Public Class ProgramFixture
         Mouse("Up", MouseButtons.Right, tile)
         Ui(Sub() action(View))
     End Sub
-
-    ''' <summary>
-    ''' Waits for a dialog with this title to open, and returns it.
-    ''' </summary>
-    Public Function WaitForDialog(ByVal title As String) As Form
-        Dim found As Form = Nothing
-        WaitUntil(Function()
-                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                          If f.Visible AndAlso f.Text = title Then found = f
-                      Next
-                      Return found IsNot Nothing
-                  End Function)
-        Return found
-    End Function
 
     ''' <summary>
     ''' A new layout with a line of track from (4, 10) to (14, 10) and a branch at (10, 10),
