@@ -323,7 +323,7 @@ Public Class LocomotiveDevice
             If firstSpeedChange Then
                 ' On a direction change, byte 15 goes first and the setpoint follows only if above
                 ' zero. Lights add 16, so step 5 with lights on sends 21, and the largest byte is
-                ' 14 + 16 = 30.
+                ' 15 + 16 = 31, a direction change with the lights on.
                 [Global].DataLink.SendCommand(CByte(15 + (mTargetLights * 16)), CByte(Address))
                 If mSetpoint > 0 Then
                     [Global].DataLink.SendCommand(CByte(mSetpoint + (mTargetLights * 16)), CByte(Address))

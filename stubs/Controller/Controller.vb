@@ -28,7 +28,7 @@ Module Controller
         Do
             Dim b As Integer = port.ReadByte()
             If b < 0 Then Exit Do
-            If first < 0 AndAlso (b <= 30 OrElse (b >= &H40 AndAlso b <= &H4F) OrElse b = &H21 OrElse b = &H22) Then
+            If first < 0 AndAlso (b <= 31 OrElse (b >= &H40 AndAlso b <= &H4F) OrElse b = &H21 OrElse b = &H22) Then
                 ' The first byte of a two-byte command; the address follows.
                 first = b
                 Continue Do
@@ -56,7 +56,7 @@ Module Controller
     End Sub
 
     Private Sub PrintCommand(ByVal command As Integer, ByVal address As Integer)
-        If command <= 30 Then
+        If command <= 31 Then
             Dim lights As String = If((command And 16) <> 0, "on", "off")
             If (command And 15) = 15 Then
                 Console.WriteLine("Locomotive {0} direction change, lights {1}", address, lights)
