@@ -288,6 +288,9 @@ Public Class LiveUpdate
             m_latestVersion = DirectCast(serializer.Deserialize(System.Xml.XmlReader.Create(reader, settings)), Version)
         Catch ex As Exception
             Console.WriteLine(ex.Message)
+        Finally
+            ' An open response holds one of the two connections a client may have to the host.
+            If response IsNot Nothing Then response.Close()
         End Try
     End Sub
 

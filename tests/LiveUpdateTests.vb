@@ -11,7 +11,8 @@ Public Class LiveUpdateTests
     End Sub
 
     ''' <summary>
-    ''' Serves one Version.xml through a proxy on a loopback port, as the update server does.
+    ''' Serves one Version.xml, and the running program as the new exe, through a proxy on a
+    ''' loopback port, as the update server does.
     ''' </summary>
     Private Function Serve(ByVal versionXml As String) As HttpListener
         Dim listener As New HttpListener()
@@ -21,8 +22,16 @@ Public Class LiveUpdateTests
                                      Try
                                          Do
                                              Dim context As HttpListenerContext = listener.GetContext()
-                                             Dim data As Byte() = Text.Encoding.UTF8.GetBytes(versionXml)
-                                             If context.Request.Url.AbsolutePath <> "/liveupdate/ttls/Version.xml" Then context.Response.StatusCode = 404 Else context.Response.OutputStream.Write(data, 0, data.Length)
+                                             Dim data As Byte() = Nothing
+                                             Select Case context.Request.Url.AbsolutePath
+                                                 Case "/liveupdate/ttls/Version.xml" : data = Text.Encoding.UTF8.GetBytes(versionXml)
+                                                 Case "/liveupdate/ttls/TrainTrekLS.exe" : data = File.ReadAllBytes("TrainTrekLS.exe")
+                                                 Case Else : context.Response.StatusCode = 404
+                                             End Select
+                                             If data IsNot Nothing Then
+                                                 context.Response.ContentLength64 = data.Length
+                                                 context.Response.OutputStream.Write(data, 0, data.Length)
+                                             End If
                                              context.Response.Close()
                                          Loop
                                      Catch ex As Exception
@@ -34,9 +43,10 @@ Public Class LiveUpdateTests
     End Function
 
     ''' <summary>
-    ''' Opens the Live Update wizard, clicks Next and returns the text of the page it ends on.
+    ''' Opens the Live Update wizard, clicks Next (and Next again on a located update when
+    ''' download is set) and returns the text of the page it ends on.
     ''' </summary>
-    Private Function Check() As String
+    Private Function Check(Optional ByVal download As Boolean = False) As String
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:18231/")
         Dim dialog As LiveUpdate = P.Ui(Function()
                                             Dim d As New LiveUpdate
@@ -45,12 +55,20 @@ Public Class LiveUpdateTests
                                             Return d
                                         End Function)
         Dim page As Control = Nothing
-        ProgramFixture.WaitUntil(Function() P.Ui(Function()
-                                                     For Each panel As Control In New Control() {dialog.PanelLocated, dialog.PanelNoUpdate, dialog.PanelFailed}
-                                                         If panel.Visible Then page = panel
-                                                     Next
-                                                     Return page IsNot Nothing
-                                                 End Function))
+        Dim pages As Control() = {dialog.PanelLocated, dialog.PanelNoUpdate, dialog.PanelFailed}
+        Do
+            ProgramFixture.WaitUntil(Function() P.Ui(Function()
+                                                         For Each panel As Control In pages
+                                                             If panel.Visible Then page = panel
+                                                         Next
+                                                         Return page IsNot Nothing
+                                                     End Function))
+            If Not download OrElse page IsNot dialog.PanelLocated Then Exit Do
+            download = False
+            page = Nothing
+            pages = {dialog.PanelComplete, dialog.PanelFailed}
+            P.Ui(Sub() dialog.ButtonNext.PerformClick())
+        Loop
         Dim name As String = page.Name
         If page Is dialog.PanelLocated Then name &= " " & P.Ui(Function() dialog.LabelLatestVersion.Text)
         P.Ui(Sub() dialog.Close())
@@ -63,8 +81,17 @@ Public Class LiveUpdateTests
         Dim current As String = File.ReadAllText("Version.xml")
         Dim newer As String = current.Replace("<BuildVersion>0<", "<BuildVersion>1<")
         Using listener As HttpListener = Serve(newer)
-            Assert.StartsWith("PanelLocated TrainTrekLS-1.0.1.0 (", Check())
+            ' A check that kept its response would hold one of the client's two connections to
+            ' the host, and the third request would wait for ever.
+            For i As Integer = 1 To 3
+                Assert.StartsWith("PanelLocated TrainTrekLS-1.0.1.0 (", Check())
+            Next
+            Assert.Equal("PanelComplete", Check(True))
         End Using
+        ' Closing on the complete page put the download (the same bytes) in place of the exe.
+        For Each backup As String In Directory.GetFiles(".", "TrainTrekLS-*.exe")
+            File.Delete(backup)
+        Next
         Using listener As HttpListener = Serve(current)
             Assert.Equal("PanelNoUpdate", Check())
         End Using
