@@ -998,6 +998,8 @@ Public Class MainForm
     Private Sub MenuItemFilePrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemFilePrint.Click
         Dim dialog As New PrintDialog
         dialog.Document = mPrintDocument
+        ' A preview leaves its own controller in the shared document; give it the printer's.
+        mPrintDocument.PrintController = New System.Drawing.Printing.StandardPrintController()
         If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
                 ' Print raises PrintPage once per page. The handler never sets HasMorePages, so
@@ -1024,6 +1026,8 @@ Public Class MainForm
     Private Sub MenuItemFilePrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemFilePrintPreview.Click
         Dim dialog As New PrintPreviewDialog
         dialog.Document = mPrintDocument
+        ' The preview puts its controller in only when the one from a print is not there.
+        mPrintDocument.PrintController = New System.Drawing.Printing.StandardPrintController()
         dialog.WindowState = FormWindowState.Maximized
         dialog.ShowDialog()
     End Sub
