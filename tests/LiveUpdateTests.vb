@@ -54,25 +54,27 @@ Public Class LiveUpdateTests
                                             d.ButtonNext.PerformClick()
                                             Return d
                                         End Function)
-        Dim page As Control = Nothing
-        Dim pages As Control() = {dialog.PanelLocated, dialog.PanelNoUpdate, dialog.PanelFailed}
-        Do
-            ProgramFixture.WaitUntil(Function() P.Ui(Function()
-                                                         For Each panel As Control In pages
-                                                             If panel.Visible Then page = panel
-                                                         Next
-                                                         Return page IsNot Nothing
-                                                     End Function))
-            If Not download OrElse page IsNot dialog.PanelLocated Then Exit Do
-            download = False
-            page = Nothing
-            pages = {dialog.PanelComplete, dialog.PanelFailed}
+        Dim page As Control = Landing(dialog.PanelLocated, dialog.PanelNoUpdate, dialog.PanelFailed)
+        If download AndAlso page Is dialog.PanelLocated Then
             P.Ui(Sub() dialog.ButtonNext.PerformClick())
-        Loop
+            page = Landing(dialog.PanelComplete, dialog.PanelFailed)
+        End If
         Dim name As String = page.Name
         If page Is dialog.PanelLocated Then name &= " " & P.Ui(Function() dialog.LabelLatestVersion.Text)
         P.Ui(Sub() dialog.Close())
         Return name
+    End Function
+
+    ''' <summary>
+    ''' Waits until one of the wizard's pages is shown, and returns it.
+    ''' </summary>
+    Private Function Landing(ParamArray pages As Control()) As Control
+        Dim page As Control = Nothing
+        ProgramFixture.WaitUntil(Function() P.Ui(Function()
+                                                     page = pages.FirstOrDefault(Function(panel) panel.Visible)
+                                                     Return page IsNot Nothing
+                                                 End Function))
+        Return page
     End Function
 
     <Fact>
