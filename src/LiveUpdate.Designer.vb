@@ -454,7 +454,7 @@ Partial Class LiveUpdate
         Me.Controls.Add(Me.PanelDownloading)
         Me.Controls.Add(Me.PanelClosing)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.ImeMode = System.Windows.Forms.ImeMode.Katakana
+        Me.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "LiveUpdate"

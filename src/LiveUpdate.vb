@@ -350,9 +350,9 @@ Public Class LiveUpdate
             ' test if the file names are identical
             If m_latestVersion.FileName.Equals(FILE_NAME) Then
 
-                ' build the current and latest version numbers
-                Dim currVersionNumber As Integer = m_currentVersion.MajorVersion * 256 * 256 * 256 + m_currentVersion.MinorVersion * 256 * 256 + m_currentVersion.BuildVersion * 256 + m_currentVersion.PrivateVersion
-                Dim latestVersionNumber As Integer = m_latestVersion.MajorVersion * 256 * 256 * 256 + m_latestVersion.MinorVersion * 256 * 256 + m_latestVersion.BuildVersion * 256 + m_latestVersion.PrivateVersion
+                ' build the current and latest version numbers, compared part by part
+                Dim currVersionNumber As New System.Version(m_currentVersion.MajorVersion, m_currentVersion.MinorVersion, m_currentVersion.BuildVersion, m_currentVersion.PrivateVersion)
+                Dim latestVersionNumber As New System.Version(m_latestVersion.MajorVersion, m_latestVersion.MinorVersion, m_latestVersion.BuildVersion, m_latestVersion.PrivateVersion)
 
                 ' test if the latest version number is greater than the current version number
                 If latestVersionNumber > currVersionNumber Then
@@ -381,9 +381,9 @@ Public Class LiveUpdate
             Return
         End If
 
-        Dim fs As FileStream
+        Dim fs As FileStream = Nothing
         Dim request As HttpWebRequest
-        Dim response As HttpWebResponse
+        Dim response As HttpWebResponse = Nothing
         Dim reader As BinaryReader
         Dim writer As BinaryWriter
         Dim bytes As Byte()
@@ -403,7 +403,7 @@ Public Class LiveUpdate
             response = DirectCast(request.GetResponse(), HttpWebResponse)
 
             ' create stream
-            fs = New FileStream(TEMP_NAME, FileMode.OpenOrCreate)
+            fs = New FileStream(TEMP_NAME, FileMode.Create)
             reader = New BinaryReader(response.GetResponseStream)
             writer = New BinaryWriter(fs)
 
@@ -420,10 +420,18 @@ Public Class LiveUpdate
             writer.Close()
             reader.Close()
 
+            ' a download of another size than the version file gives is not put in place
+            If numBytesSoFar <> m_latestVersion.FileSize Then
+                Throw New IOException("Downloaded " + numBytesSoFar.ToString + " of " + m_latestVersion.FileSize.ToString + " bytes")
+            End If
+
             ' enter complete state
             BeginInvoke(New MethodInvoker(AddressOf EnterCompleteState))
         Catch ex As Exception
             Console.WriteLine(ex.Message)
+            ' the temp file and the connection are let go, so the temp file can be deleted
+            If fs IsNot Nothing Then fs.Close()
+            If response IsNot Nothing Then response.Close()
             BeginInvoke(New MethodInvoker(AddressOf EnterFailureState))
         End Try
     End Sub

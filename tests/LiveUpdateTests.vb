@@ -82,18 +82,28 @@ Public Class LiveUpdateTests
         ' MainForm wrote the running version to Version.xml when it loaded.
         Dim current As String = File.ReadAllText("Version.xml")
         Dim newer As String = current.Replace("<BuildVersion>0<", "<BuildVersion>1<")
+        Dim size As Long = New FileInfo("TrainTrekLS.exe").Length
         Using listener As HttpListener = Serve(newer)
             ' A check that kept its response would hold one of the client's two connections to
             ' the host, and the third request would wait for ever.
             For i As Integer = 1 To 3
                 Assert.StartsWith("PanelLocated TrainTrekLS-1.0.1.0 (", Check())
             Next
+            ' A longer download left from an earlier try is written over.
+            File.WriteAllBytes("LiveUpdate.dat", New Byte(CInt(size) + 1000) {})
             Assert.Equal("PanelComplete", Check(True))
         End Using
         ' Closing on the complete page put the download (the same bytes) in place of the exe.
+        Assert.Equal(size, New FileInfo("TrainTrekLS.exe").Length)
         For Each backup As String In Directory.GetFiles(".", "TrainTrekLS-*.exe")
             File.Delete(backup)
         Next
+        ' Major version 128 is newer too; a download shorter than the version file gives fails.
+        Using listener As HttpListener = Serve(current.Replace("<MajorVersion>1<", "<MajorVersion>128<").Replace("<FileSize>" & size, "<FileSize>" & (size + 1)))
+            Assert.StartsWith("PanelLocated TrainTrekLS-128.0.0.0 (", Check())
+            Assert.Equal("PanelFailed", Check(True))
+        End Using
+        Assert.Empty(Directory.GetFiles(".", "TrainTrekLS-*.exe"))
         Using listener As HttpListener = Serve(current)
             Assert.Equal("PanelNoUpdate", Check())
         End Using
