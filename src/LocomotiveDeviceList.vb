@@ -30,14 +30,16 @@ Public Class LocomotiveDeviceList
         Dim now As System.TimeSpan = Date.Now.TimeOfDay()
         Dim dt As System.TimeSpan = now.Subtract(mLastTime)
         Dim device As LocomotiveDevice
+        ' Past midnight the time of day starts again at zero.
+        If dt < System.TimeSpan.Zero Then dt = dt.Add(System.TimeSpan.FromDays(1))
 
         'remember current time value for next iteration
         mLastTime = now
 
         'update each system device
         For Each device In List
-            ' A 100 ms tick passes 0.1 seconds to the filter.
-            device.UpdateMomentumFilter(dt.Milliseconds / 1000.0#)
+            ' A 100 ms tick passes 0.1 seconds to the filter, a late tick all the time it waited.
+            device.UpdateMomentumFilter(dt.TotalMilliseconds / 1000.0#)
         Next
 
     End Sub

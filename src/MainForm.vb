@@ -382,6 +382,8 @@ Public Class MainForm
         If Not SaveChanges() Then
             Exit Sub
         End If
+        ' End skips the Closing handler, so the controller link is dropped here.
+        [Global].DataLink.Disconnect()
         End
     End Sub
 #End Region

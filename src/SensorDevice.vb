@@ -77,6 +77,7 @@ Public Class SensorDevice
         Dim form As New DeviceProperties(Me)
         form.Text = "Sensor Properties"
         form.ShowDialog()
+        form.Dispose()
     End Sub
 
     Public Overrides Sub RestoreDefaults()

@@ -17,6 +17,9 @@ Public Class ThrottleForm
         mThrottleGuiTimer.Enabled = True
     End Sub
 
+    ' Set while the timer shows the engine's values in the controls.
+    Private mRefreshing As Boolean
+
     'form load
     Private Sub Throttle_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -117,9 +120,10 @@ Public Class ThrottleForm
             End If
         Next d
         LabelDirection.Text = direction
-        ' Setting Checked raises the CheckedChanged handlers, which write these values back to
-        ' each device at this address. This includes the all-false defaults when power is off.
+        ' Setting Checked raises the CheckedChanged handlers; while mRefreshing is set they write
+        ' nothing back, so the all-false defaults shown when power is off reach no device.
         ' TrackBar.Scroll is not raised by setting Value in code.
+        mRefreshing = True
         mLights.Checked = lights
         mBrakes.Checked = brakes
         mInertia.Checked = inertia
@@ -127,6 +131,7 @@ Public Class ThrottleForm
         CheckBoxF2.Checked = f2
         CheckBoxF3.Checked = f3
         CheckBoxF4.Checked = f4
+        mRefreshing = False
         ' Both the TrackBar and the ProgressBar throw if a value lies outside 0..Maximum. If
         ' anything here throws, the Start call below is never reached and the window stops
         ' refreshing.
@@ -155,6 +160,7 @@ Public Class ThrottleForm
     End Sub
 
     Private Sub mLights_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mLights.CheckedChanged
+        If mRefreshing Then Exit Sub
         'for TESTING only
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
@@ -173,6 +179,7 @@ Public Class ThrottleForm
     'not all functions are lockable
     'turn off F1
     Private Sub CheckBoxF1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxF1.CheckedChanged
+        If mRefreshing Then Exit Sub
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
         For Each d As LocomotiveDevice In [Global].Layout.DeviceList.LocomotiveDeviceList
@@ -183,6 +190,7 @@ Public Class ThrottleForm
     End Sub
     'turn off F2
     Private Sub CheckBoxF2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxF2.CheckedChanged
+        If mRefreshing Then Exit Sub
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
         For Each d As LocomotiveDevice In [Global].Layout.DeviceList.LocomotiveDeviceList
@@ -193,6 +201,7 @@ Public Class ThrottleForm
     End Sub
     'turn off F3
     Private Sub CheckBoxF3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxF3.CheckedChanged
+        If mRefreshing Then Exit Sub
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
         For Each d As LocomotiveDevice In [Global].Layout.DeviceList.LocomotiveDeviceList
@@ -203,6 +212,7 @@ Public Class ThrottleForm
     End Sub
     'turn off F4
     Private Sub CheckBoxF4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxF4.CheckedChanged
+        If mRefreshing Then Exit Sub
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
         For Each d As LocomotiveDevice In [Global].Layout.DeviceList.LocomotiveDeviceList
@@ -214,6 +224,7 @@ Public Class ThrottleForm
 
 
     Private Sub mBrakes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mBrakes.CheckedChanged
+        If mRefreshing Then Exit Sub
         'for TESTING only
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)
@@ -225,6 +236,7 @@ Public Class ThrottleForm
     End Sub
 
     Private Sub mInertia_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mInertia.CheckedChanged
+        If mRefreshing Then Exit Sub
         'for TESTING only
         Dim address As Integer
         address = CInt(NumericUpDownAddress.Value)

@@ -63,14 +63,39 @@ Public Class RunTests
         Assert.True(last.X > start.X)
         Assert.Equal(14.0, device.Velocity)
 
-        ' The emergency stop ends the ramp at once; power off puts everything home.
-        P.Ui(Sub() throttle.mEmergencyStop.PerformClick())
+        ' The emergency stop ends the ramp at once; power off puts everything home, inertia on.
+        P.Ui(Sub()
+                 throttle.mEmergencyStop.PerformClick()
+                 throttle.mInertia.Checked = True
+             End Sub)
         Assert.Equal(0.0, device.CommandVelocity)
         P.Command("OnSystemPowerOff")
         Assert.Equal(start, P.Ui(Function() device.Locomotive.GetCartesian()))
         Assert.False(sensor.Active)
+        ' The window's all-off controls with power off are not written back to the engine.
+        ProgramFixture.WaitUntil(Function() P.Ui(Function() throttle.LabelDirection.Text) = "None")
+        Assert.True(device.InertiaEnabled)
         P.Command("OnViewThrottle")
     End Sub
+
+    <Fact>
+    Public Sub InertiaCountsAllTheTimeALateTickWaited()
+        P.NewLayout()
+        P.Drag("Track", New Point(4, 10), New Point(14, 10))
+        P.RightClick(New Point(7, 10), Sub(v) v.OnInsertLocomotive())
+        Dim device As LocomotiveDevice = [Global].Layout.DeviceList.LocomotiveDeviceList(0)
+        P.Command("OnSystemPowerOn")
+        ' 3.5 speed steps a second; the program is busy for two seconds.
+        P.Ui(Sub()
+                 device.OnAccelTime(4)
+                 device.OnForward(14)
+                 Threading.Thread.Sleep(2000)
+             End Sub)
+        P.Pump(150)
+        Assert.True(device.CommandVelocity > 6, device.CommandVelocity.ToString())
+        P.Command("OnSystemPowerOff")
+    End Sub
+
 
     <Fact>
     Public Sub RunMenuTogglesTurnoutAndAccessoryAndUncouplesCars()
