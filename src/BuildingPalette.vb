@@ -43,8 +43,10 @@ Partial Public Class BuildingPalette
         t = (mIndex \ 4) * 32
         w = 31
         h = 31
-        e.Graphics.FillRectangle(New System.Drawing.SolidBrush(Color.FromArgb(127, 0, 255, 0)), l, t, w, h)
-        e.Graphics.DrawRectangle(New System.Drawing.Pen(Color.Black), l, t, w, h)
+        Using b As New System.Drawing.SolidBrush(Color.FromArgb(127, 0, 255, 0))
+            e.Graphics.FillRectangle(b, l, t, w, h)
+        End Using
+        e.Graphics.DrawRectangle(Pens.Black, l, t, w, h)
     End Sub
 
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown

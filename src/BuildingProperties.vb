@@ -60,12 +60,15 @@ Partial Public Class BuildingProperties
             PanelColor.Invalidate()
             PanelPreview.Invalidate()
         End If
+        cd.Dispose()
 
     End Sub
 
     Private Sub PanelPreview_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelPreview.Paint
 
-        e.Graphics.FillRectangle(New SolidBrush(PanelPreview.BackColor), e.ClipRectangle)
+        Using b As New SolidBrush(PanelPreview.BackColor)
+            e.Graphics.FillRectangle(b, e.ClipRectangle)
+        End Using
 
         Dim index As Integer
         Dim tw, th As Integer
@@ -95,6 +98,7 @@ Partial Public Class BuildingProperties
 
             ' The tile is stretched to the whole panel.
             .DrawImage(mTiles, destRec, srcx, srcy, tw, th, GraphicsUnit.Pixel, imgAttr)
+            imgAttr.Dispose()
         End With
     End Sub
 
@@ -104,7 +108,9 @@ Partial Public Class BuildingProperties
     End Sub
 
     Private Sub PanelColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelColor.Paint
-        e.Graphics.FillRectangle(New SolidBrush(mColor), e.ClipRectangle)
+        Using b As New SolidBrush(mColor)
+            e.Graphics.FillRectangle(b, e.ClipRectangle)
+        End Using
     End Sub
 
 End Class

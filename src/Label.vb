@@ -42,6 +42,7 @@ Public Class Label
     Public Overridable Sub OnProperties()
         Dim properties As New LabelProperties(Me)
         properties.ShowDialog()
+        properties.Dispose()
     End Sub
 
 End Class

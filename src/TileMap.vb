@@ -836,6 +836,8 @@ Public Class TileMap
         Do While mCurrentSnapshot < mUndoStack.Count
             mUndoStack.Remove(mCurrentSnapshot + 1)
         Loop
+        ' A saved state among the removed ones can never be reached again.
+        If mCleanSnapshot > mRunningSnapshot Then mCleanSnapshot = -1
 
         ' serialize
         Dim tmp As String = Serialization
@@ -937,8 +939,11 @@ Public Class TileMap
             If [Global].DebugSaveLoad Then Console.WriteLine("Saving ...")
             ' Serialization is read after homing, so the home positions are what gets written.
             Dim writer As System.IO.StreamWriter = New System.IO.StreamWriter(filename)
-            writer.Write([Serialization])
-            writer.Close()
+            Try
+                writer.Write([Serialization])
+            Finally
+                writer.Close()
+            End Try
             If [Global].DebugSaveLoad Then Console.WriteLine("Save complete ...")
 
             ' The pause is lifted on both the success and failure paths.
@@ -964,8 +969,11 @@ Public Class TileMap
             ' read
             If [Global].DebugSaveLoad Then Console.WriteLine("Loading ... ")
             Dim reader As System.IO.StreamReader = New System.IO.StreamReader(filename)
-            [Serialization] = reader.ReadToEnd()
-            reader.Close()
+            Try
+                [Serialization] = reader.ReadToEnd()
+            Finally
+                reader.Close()
+            End Try
 
             ' randomize
             Randomize()

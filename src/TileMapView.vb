@@ -357,6 +357,11 @@ Public Class TileMapView
             ' Zoom 2 gives radius 3; the sum rounds to an Integer.
             mIndicatorRadius = 1 + mTileZoom
 
+            ' The sheets of the last zoom are let go before they are replaced.
+            For Each sheet As Bitmap In New Bitmap() {mTrackTiles, mGrassTiles, mGrassTransitionTiles, mWaterTiles, mDeepWaterTiles, mWaterTransitionTiles, mRoadTiles, mCarsRedTiles, mCarsGreenTiles, mCarsBlueTiles, mCarsGrayTiles, mTreeTiles, mTreeTransitionTiles, mBuildingTiles}
+                If sheet IsNot Nothing Then sheet.Dispose()
+            Next
+
             mTrackTiles = LoadBitmap2("square_TrackTiles.png", mTileWidth * 8, mTileHeight * 5, True)
 
             ' Nearest-neighbour scaling copies source pixels without blending them.
@@ -385,8 +390,10 @@ Public Class TileMapView
             ' tile.
             file_font_size = mTileZoom * 6 + 2
             Dim g As Graphics = Graphics.FromImage(mGrassTiles)
+            If mLabelFont IsNot Nothing Then mLabelFont.Dispose()
             mLabelFont = New Font("Arial", file_font_size)
             Dim sizef As SizeF = g.MeasureString("X", mLabelFont)
+            g.Dispose()
             mLabelMargin = (mTileDY - sizef.Height) / 2
             ' Last, since scroll ranges and steps depend on the new mTileDX and mTileDY.
             UpdateLayout()
@@ -694,6 +701,8 @@ Public Class TileMapView
         Dim r As Integer = mIndicatorRadius
         g.FillEllipse(fillBrush, x - r, y - r, r * 2, r * 2)
         g.DrawEllipse(drawPen, x - r, y - r, r * 2, r * 2)
+        fillBrush.Dispose()
+        drawPen.Dispose()
     End Sub
 
     Public Shared Sub DrawIndicator2(ByVal g As Graphics, ByVal x As Integer, ByVal y As Integer, ByVal color As Color)
@@ -702,6 +711,8 @@ Public Class TileMapView
         Dim r As Integer = mIndicatorRadius
         g.FillEllipse(fillBrush, x - r, y - r, r * 2, r * 2)
         g.DrawEllipse(drawPen, x - r, y - r, r * 2, r * 2)
+        fillBrush.Dispose()
+        drawPen.Dispose()
     End Sub
 
     Public Sub DrawAccessory(ByVal g As Graphics, ByVal p As Point, ByVal accessory As AccessoryDevice)
@@ -766,6 +777,8 @@ Public Class TileMapView
         g.FillRectangle(b, r)
         g.DrawRectangle(Pens.White, r)
         g.DrawString(s, f, Brushes.White, x + margin, y + margin)
+        b.Dispose()
+        f.Dispose()
     End Sub
 
     ' Computes the lable center location in the buffer coordinate system.
@@ -1020,7 +1033,9 @@ Public Class TileMapView
         Me.DrawMap(save_graphics, save_map_rectangle)
 
         g.DrawImage(save_bitmap, r)
-        g.DrawRectangle(New Pen(Color.Black), r)
+        g.DrawRectangle(Pens.Black, r)
+        save_graphics.Dispose()
+        save_bitmap.Dispose()
 
         ' Restoring the zoom reloads every sheet and relays out the view.
         Me.Zoom = z
@@ -2022,8 +2037,10 @@ Public Class TileMapView
         Dim current As TimeSpan = DateTime.Now.TimeOfDay
         Dim span As TimeSpan = current.Subtract(mLastTime)
         mLastTime = current
-        ' / is floating-point division, so a 16 ms step passes 0.016.
-        mTileMap.Update(span.Milliseconds / 1000)
+        ' Past midnight the time of day starts again at zero.
+        If span < TimeSpan.Zero Then span = span.Add(TimeSpan.FromDays(1))
+        ' / is floating-point division, so a 16 ms step passes 0.016, a late tick all the time it waited.
+        mTileMap.Update(span.TotalMilliseconds / 1000)
         ' Paints regions already invalidated, synchronously, before the next tick.
         Me.Update()
         mSimulationTimer.Start()

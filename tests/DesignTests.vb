@@ -26,5 +26,11 @@ Public Class DesignTests
         Assert.Null(TrackAt(10, 10))
         P.Command("OnEditUndo")
         Assert.NotNull(TrackAt(10, 10))
+
+        ' Saved, undone and edited otherwise, the layout has changes again.
+        P.Ui(Sub() Tile.mTileMap.SaveFile(IO.Path.GetTempFileName()))
+        P.Command("OnEditUndo")
+        P.Drag("Track", New Point(4, 12), New Point(8, 12))
+        Assert.True([Global].Layout.Dirty)
     End Sub
 End Class
