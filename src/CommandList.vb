@@ -32,7 +32,7 @@ Public Class CommandList
     Public Sub MoveUp(ByVal index As Integer)
         If index > 0 Then
             Dim otem As Command = Me(index)
-            Me.List.Remove(otem)
+            Me.List.RemoveAt(index)
             Me.List.Insert(index - 1, otem)
         End If
     End Sub
@@ -44,7 +44,7 @@ Public Class CommandList
     Public Sub MoveDown(ByVal index As Integer)
         If index < Me.List.Count - 1 Then
             Dim otem As Command = Me(index)
-            Me.List.Remove(otem)
+            Me.List.RemoveAt(index)
             Me.List.Insert(index + 1, otem)
         End If
     End Sub

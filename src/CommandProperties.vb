@@ -40,7 +40,7 @@ Public Class CommandProperties
         ComboBoxDevice.Enabled = Not hp
         NumericUpDownAddress.Enabled = Not hp
         ComboBoxFunction.Enabled = Not hp
-        TextBoxData.Enabled = Not hp
+        TextBoxData.Enabled = Not hp And DataBoxEnabled()
     End Sub
 
     Private Function DataBoxEnabled() As Boolean

@@ -327,6 +327,7 @@ Public Class MainForm
         mTileMapView.mVScroll.Value = 0
         mTileMap.NewFile()
         mFileName = Nothing
+        mTimeTableForm.RefreshEvents()
         Refresh()
     End Sub
 

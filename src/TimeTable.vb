@@ -191,9 +191,9 @@ Public class TimeTable
   ''' Clear timetable
   ''' </summary>
   Public Sub Clear()
-    ' Events are not sent OnStop here, so their own command timers and status are left as they
-    ' are.
-    mTimer.Stop()
+    ' A running clock is stopped as by Clock Stop, so no event of the old table keeps running
+    ' its commands.
+    InternalStopClock()
     mEvents.Clear()
   End Sub
 

@@ -55,7 +55,7 @@ Public Class TimeTableEventProperties
     End Function
 
     Private Function CanMoveCommandDown() As Boolean
-        Return (mCommands.SelectedIndex < (mCommands.Items.Count - 1))
+        Return (mCommands.SelectedIndex >= 0 And mCommands.SelectedIndex < (mCommands.Items.Count - 1))
     End Function
 
     Private Sub OnAddCommand()

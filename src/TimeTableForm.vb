@@ -129,8 +129,11 @@ Public Class TimeTableForm
                 settings.XmlResolver = Nothing
                 ' The table is swapped in only after deserialization succeeds. A bad file leaves
                 ' the current table, dirty flag and snapshot stack unchanged.
-                table = CType(serializer.Deserialize(XmlReader.Create(reader, settings)), TimeTable)
-                reader.Close()
+                Try
+                    table = CType(serializer.Deserialize(XmlReader.Create(reader, settings)), TimeTable)
+                Finally
+                    reader.Close()
+                End Try
 
                 ' Update time table.
                 [Global].Layout.TimeTable = table

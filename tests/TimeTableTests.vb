@@ -56,6 +56,21 @@ Public Class TimeTableTests
     End Sub
 
     <Fact>
+    Public Sub NewTableStopsTheRunningClockAndItsEvents()
+        LayTurnoutAndLocomotive()
+        Dim turnout As TurnoutDevice = [Global].Layout.DeviceList.TurnoutDeviceList(0)
+        Dim e As TimeTableEvent = AddEvent("00:00:00", NewCommand("Clock", 0, "Delay", "1"), NewCommand("Turnout", turnout.Address, "Curved"))
+        P.Command("OnSystemPowerOn")
+        P.Command("OnSystemStartClock")
+        ProgramFixture.WaitUntil(Function() e.Status = "In Progress")
+        P.Ui(Sub() MainForm.mTimeTableForm.mMainMenuFileNew.PerformClick())
+        Assert.Equal("Stopped", P.Ui(Function() MainForm.mTimeTableForm.mStatePanel.Text))
+        P.Pump(1500)
+        Assert.Equal(TurnoutDevice.STATE_ENUM.STRAIGHT, turnout.State)
+        P.Command("OnSystemPowerOff")
+    End Sub
+
+    <Fact>
     Public Sub WaitAndDelayHoldTheCommandBack()
         LayTurnoutAndLocomotive()
         Dim loco As LocomotiveDevice = [Global].Layout.DeviceList.LocomotiveDeviceList(0)
