@@ -24,7 +24,7 @@ Public Class Boxcar
             ' polygon never crosses itself.
             Dim p() As Point = {a, c, e, f, d, b}
             g.FillPolygon(GetFillBrush(), p)
-            g.DrawPolygon(New Pen(Color.White), p)
+            g.DrawPolygon(Pens.White, p)
         Else
             Dim ta As Tracker = CreateAdjustedTracker(0.46)
             Dim tb As Tracker = CreateAdjustedTracker(-0.46)
@@ -44,7 +44,7 @@ Public Class Boxcar
             Dim f As New Point(b.X + (radius * Math.Cos(angle135)), b.Y + (radius * Math.Sin(angle135)))
             Dim p() As Point = {c, e, f, d}
             g.FillPolygon(GetFillBrush(), p)
-            g.DrawPolygon(New Pen(Color.White), p)
+            g.DrawPolygon(Pens.White, p)
         End If
 
         If mDebugMode Then
@@ -54,7 +54,7 @@ Public Class Boxcar
     Private Sub DrawDebug(ByVal g As Graphics)
         ' The debug overlay is a centreline through three track points, plus two lines from the
         ' front point to half-width points at the middle, marking which end is the front.
-        Dim debugPen As Object = New Pen(Color.White)
+        Dim debugPen As Object = Pens.White
         Dim ta As Tracker = CreateAdjustedTracker(0.35)
         Dim tb As Tracker = CreateAdjustedTracker(0)
         Dim tc As Tracker = CreateAdjustedTracker(-0.35)

@@ -473,7 +473,7 @@ Public Class RollingStock
 
             'Setup brushes and pen styles
             frontBrush = New SolidBrush(Color.FromArgb(128, 0, 0, 0)) 'Partially transparent black.
-            frontPen = New Pen(Color.White)
+            frontPen = Pens.White
 
 
             'Draw the indicator. Note: this is getting drawn twice for each coupler, once for each track.
@@ -482,6 +482,7 @@ Public Class RollingStock
             r = TileMapView.mIndicatorRadius
             g.FillEllipse(frontBrush, center.X - r, center.Y - r, r * 2, r * 2)
             g.DrawEllipse(frontPen, center.X - r, center.Y - r, r * 2, r * 2)
+            frontBrush.Dispose()
 
         End If
 
@@ -495,7 +496,7 @@ Public Class RollingStock
 
             'Setup brushes and pen styles
             rearBrush = New SolidBrush(Color.FromArgb(128, 0, 0, 0)) 'Partially transparent black.
-            rearPen = New Pen(Color.White)
+            rearPen = Pens.White
 
             'Draw the indicator. Note: this is getting drawn twice for each coupler, once for each track.
             Dim r As Integer
@@ -503,6 +504,7 @@ Public Class RollingStock
             r = TileMapView.mIndicatorRadius
             g.FillEllipse(rearBrush, center.X - r, center.Y - r, r * 2, r * 2)
             g.DrawEllipse(rearPen, center.X - r, center.Y - r, r * 2, r * 2)
+            rearBrush.Dispose()
         End If
     End Sub
 
@@ -534,8 +536,8 @@ Public Class RollingStock
             farAhead = wayAhead.GetAdjustedCopy(0.5)
             immediatelyAhead = farAhead.GetAdjustedCopy(0.5)
 
-            If (farAhead.Track Is mTracker.Track = False) And farAhead.Track.IsBlocked(farAhead.Path) Then
-                'If we move on a different track, is it blocked?
+            If (farAhead.Track Is mTracker.Track = False) AndAlso (farAhead.Track Is Nothing OrElse farAhead.Track.IsBlocked(farAhead.Path)) Then
+                'If we move on a different track, is it blocked? Past an open end there is none, which blocks too.
                 wayAhead = mTracker
                 ' wayAhead is now the same object as mTracker, so this sets the car's own
                 ' position: it stays at the centre of its tile.
@@ -572,7 +574,7 @@ Public Class RollingStock
             farAhead = wayAhead.GetAdjustedCopy(-0.5)
             immediatelyAhead = farAhead.GetAdjustedCopy(-0.5)
 
-            If (farAhead.Track Is mTracker.Track) = False And farAhead.Track.IsBlocked(farAhead.Path) Then
+            If (farAhead.Track Is mTracker.Track) = False AndAlso (farAhead.Track Is Nothing OrElse farAhead.Track.IsBlocked(farAhead.Path)) Then
                 wayAhead = mTracker
                 wayAhead.Position = 0.5
             ElseIf immediatelyAhead.Track Is Nothing Then
@@ -672,6 +674,7 @@ Public Class RollingStock
         Dim d As RollingStockProperties
         d = New RollingStockProperties(Me)
         d.ShowDialog()
+        d.Dispose()
     End Sub
 
     ''' <summary>

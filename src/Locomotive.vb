@@ -116,6 +116,7 @@ Public Class Locomotive
         Dim p() As Point = {b, c, d, a}
         Dim b1 As New SolidBrush(Color.FromArgb(128, 255, 255, 127))
         g.FillPolygon(b1, p)
+        b1.Dispose()
     End Sub
     Public Overrides Sub Draw(ByVal g As Graphics)
         If mHugCurves Then
@@ -134,7 +135,7 @@ Public Class Locomotive
             Dim h As Point = tc.GetCartesian(Width, -90)
             Dim p() As Point = {a, b, d, f, h, e, c}
             g.FillPolygon(GetFillBrush(), p)
-            g.DrawPolygon(New Pen(Color.White), p)
+            g.DrawPolygon(Pens.White, p)
         Else
             Dim ta As Tracker = CreateAdjustedTracker(0.46)
             Dim tb As Tracker = CreateAdjustedTracker(-0.46)
@@ -156,7 +157,7 @@ Public Class Locomotive
             Dim h As New Point(d.X + (radius * Math.Cos(angle135)), d.Y + (radius * Math.Sin(angle135)))
             Dim p() As Point = {b, c, f, h, e}
             g.FillPolygon(GetFillBrush(), p)
-            g.DrawPolygon(New Pen(Color.White), p)
+            g.DrawPolygon(Pens.White, p)
         End If
 
         DrawLights(g)
@@ -171,6 +172,7 @@ Public Class Locomotive
     Public Overrides Sub OnProperties()
         Dim dlg As New LocomotiveProperties(Me)
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
 
     Public Overrides Sub Invalidate()

@@ -113,10 +113,13 @@ Public Class LocomotiveProperties
             'Update panel
             PanelColor.Invalidate()
         End If
+        colorDialog.Dispose()
     End Sub
 
     Private Sub PanelColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelColor.Paint
         ' Paints from mColor, so the swatch shows the unsaved choice.
-        e.Graphics.FillRectangle(New SolidBrush(mColor), e.ClipRectangle)
+        Using b As New SolidBrush(mColor)
+            e.Graphics.FillRectangle(b, e.ClipRectangle)
+        End Using
     End Sub
 End Class

@@ -23,6 +23,7 @@ Partial Public Class RollingStockProperties
             mColor = ColorSelector.Color
             PanelColor.Invalidate()
         End If
+        ColorSelector.Dispose()
     End Sub
 
     Private Sub RollingStockProperties_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -30,7 +31,9 @@ Partial Public Class RollingStockProperties
     End Sub
 
     Private Sub PanelColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelColor.Paint
-        e.Graphics.FillRectangle(New SolidBrush(mColor), e.ClipRectangle)
+        Using b As New SolidBrush(mColor)
+            e.Graphics.FillRectangle(b, e.ClipRectangle)
+        End Using
     End Sub
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click

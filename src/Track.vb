@@ -104,6 +104,8 @@ Public MustInherit Class Track
         Dim c As Point
         c = Tile.mTileMap.GetNextTileCoordinate(t.mCoord, d)
         n = Tile.mTileMap.GetTile(c.X, c.Y)
+        ' An end that faces the map edge or a tile without track leads nowhere.
+        If n Is Nothing OrElse n.Track Is Nothing Then Return Nothing
         tn = n.Track
         ' Leaving by direction d means the neighbour is entered from the opposite side. For
         ' example, leaving by 2 enters the neighbour from 6.
@@ -136,6 +138,8 @@ Public MustInherit Class Track
         Dim c As Point
         c = Tile.mTileMap.GetNextTileCoordinate(t.mCoord, d)
         n = Tile.mTileMap.GetTile(c.X, c.Y)
+        ' An end that faces the map edge or a tile without track leads nowhere.
+        If n Is Nothing OrElse n.Track Is Nothing Then Return Nothing
         tn = n.Track
         path = tn.ConnectedPath((d + 4) Mod 8)
 

@@ -57,8 +57,8 @@ Public Class Tracker
         Me.Track = Nothing
         Path = 0
         Position = 0.5
-        ' With polarity 0, Adjust never moves the tracker.
-        Polarity = 0.0
+        ' In the track's polarity, as the other trackers start.
+        Polarity = 1.0
     End Sub
 
     ' Copy contents of another locator object.
@@ -227,6 +227,9 @@ Public Class Tracker
         Dim tp As Byte
         Dim n As Track
         Dim np As Byte
+
+        ' A tracker that has run off an open end has no track to move along.
+        If Track Is Nothing Then Exit Sub
 
         'this tracker's potential new position
         cp = Position + (distance * Polarity)

@@ -96,6 +96,35 @@ Public Class RunTests
         P.Command("OnSystemPowerOff")
     End Sub
 
+    <Fact>
+    Public Sub TrainsStopAtTheOpenEndsOfALoadedLayout()
+        ' A layout file of straight pieces from (4, 10) to (9, 10), with no bumper at either end.
+        P.NewLayout()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<Layout><TrackList>" & String.Concat(Enumerable.Range(4, 6).Select(Function(x) "<Straight X=""" & x & """ Y=""10"" Index=""2"" />")) & "</TrackList></Layout>")
+        P.Ui(Sub() Tile.mTileMap.LoadFile(file))
+
+        ' On each end piece a locomotive drives at the open end (forward is west on these pieces).
+        P.RightClick(New Point(4, 10), Sub(v) v.OnInsertLocomotive())
+        P.RightClick(New Point(9, 10), Sub(v) v.OnInsertLocomotive())
+        Dim devices As LocomotiveDevice() = [Global].Layout.DeviceList.LocomotiveDeviceList.Cast(Of LocomotiveDevice).ToArray()
+        Dim centres As Point() = devices.Select(Function(d) P.Ui(Function() d.Locomotive.GetCartesian())).ToArray()
+        P.Command("OnSystemPowerOn")
+        P.Ui(Sub()
+                 devices(0).InertiaEnabled = False
+                 devices(0).OnForward(14)
+                 devices(1).InertiaEnabled = False
+                 devices(1).OnReverse(14)
+             End Sub)
+        P.Pump(1000)
+        Assert.Equal(centres, devices.Select(Function(d) P.Ui(Function() d.Locomotive.GetCartesian())).ToArray())
+        P.Command("OnSystemPowerOff")
+
+        ' Delete looks for stock beyond the open end: the first takes the locomotive, the second the piece.
+        P.RightClick(New Point(9, 10), Sub(v) v.MenuItemEditDelete.PerformClick())
+        P.RightClick(New Point(9, 10), Sub(v) v.MenuItemEditDelete.PerformClick())
+        Assert.Null(P.TileAt(9, 10).Track)
+    End Sub
 
     <Fact>
     Public Sub RunMenuTogglesTurnoutAndAccessoryAndUncouplesCars()
