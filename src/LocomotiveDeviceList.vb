@@ -12,7 +12,7 @@ Public Class LocomotiveDeviceList
     ''' time as other UI-thread code.
     ''' </summary>
     Private mTimer As New System.Windows.Forms.Timer
-    Private mLastTime As System.TimeSpan
+    Private mLastTime As Date
 
     Public Sub New()
 
@@ -20,18 +20,17 @@ Public Class LocomotiveDeviceList
 
         AddHandler mTimer.Tick, AddressOf OnTick
         mTimer.Interval = 100
-        mLastTime = Date.Now.TimeOfDay()
+        mLastTime = Date.Now
         mTimer.Start()
 
     End Sub
 
     Private Sub OnTick(ByVal myObject As Object, ByVal myEventArgs As System.EventArgs)
 
-        Dim now As System.TimeSpan = Date.Now.TimeOfDay()
+        ' The full date and time, so a step across midnight stays positive.
+        Dim now As Date = Date.Now
         Dim dt As System.TimeSpan = now.Subtract(mLastTime)
         Dim device As LocomotiveDevice
-        ' Past midnight the time of day starts again at zero.
-        If dt < System.TimeSpan.Zero Then dt = dt.Add(System.TimeSpan.FromDays(1))
 
         'remember current time value for next iteration
         mLastTime = now

@@ -482,7 +482,7 @@ Public Class TileMapView
         ' Must follow the assignment, since the Zoom setter does nothing without a map.
         Me.Zoom = 2.0#
         ' Resetting the clock keeps the first tick's step from spanning time before the attach.
-        mLastTime = DateTime.Now.TimeOfDay
+        mLastTime = DateTime.Now
         mSimulationTimer.Enabled = True
     End Sub
 
@@ -2029,16 +2029,15 @@ Public Class TileMapView
         OnInsertBoxcar()
     End Sub
 
-    Private mLastTime As TimeSpan
+    Private mLastTime As DateTime
     Private Sub mSimulationTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mSimulationTimer.Tick
         ' Stopping during the update makes the 10 ms interval count from the end of this tick's
         ' work.
         mSimulationTimer.Stop()
-        Dim current As TimeSpan = DateTime.Now.TimeOfDay
+        ' The full date and time, so a step across midnight stays positive.
+        Dim current As DateTime = DateTime.Now
         Dim span As TimeSpan = current.Subtract(mLastTime)
         mLastTime = current
-        ' Past midnight the time of day starts again at zero.
-        If span < TimeSpan.Zero Then span = span.Add(TimeSpan.FromDays(1))
         ' / is floating-point division, so a 16 ms step passes 0.016, a late tick all the time it waited.
         mTileMap.Update(span.TotalMilliseconds / 1000)
         ' Paints regions already invalidated, synchronously, before the next tick.
