@@ -78,12 +78,18 @@ Public Class MapTests
         ' A double-click on the turnout opens its properties too.
         P.Mouse("Down", MouseButtons.Left, New Point(10, 10))
         P.Mouse("Up", MouseButtons.Left, New Point(10, 10))
-        P.Ui(Sub() P.View.BeginInvoke(New MethodInvoker(Sub() P.Handler(P.View, "TileMapView_DoubleClick"))))
+        Dim handled As Boolean = False
+        P.Ui(Sub() P.View.BeginInvoke(New MethodInvoker(Sub()
+                                                            P.Handler(P.View, "TileMapView_DoubleClick")
+                                                            handled = True
+                                                        End Sub)))
         Dim turnout As DeviceProperties = ProgramFixture.WaitForForm(Function(f) TypeOf f Is DeviceProperties AndAlso f IsNot sensor)
         P.Ui(Sub()
                  CType(turnout, DeviceProperties).NumericUpDownAddress.Value = 9
                  CType(turnout, DeviceProperties).ButtonOK.PerformClick()
              End Sub)
         ProgramFixture.WaitUntil(Function() [Global].Layout.DeviceList.TurnoutDeviceList(0).Address = 9)
+        ' The double-click saves its snapshot after the dialog; the next test must not race it.
+        ProgramFixture.WaitUntil(Function() handled)
     End Sub
 End Class
