@@ -24,7 +24,7 @@ Public Class AccessoryDeviceList
     ''' When two accessories share a tile, the first in list order keeps it and the others are only
     ''' logged.
     ''' </summary>
-    Public Overrides Function Resolve(ByVal map As TileMap) As Object
+    Public Overrides Sub Resolve(ByVal map As TileMap)
         Dim TileClass As Type = GetType(Tile)
         For Each device As AccessoryDevice In List
             If [Global].DebugSaveLoad Then Console.WriteLine("Attaching " & device.GetType.ToString & device.CoordinateString & " to " & TileClass.ToString & device.CoordinateString)
@@ -41,7 +41,7 @@ Public Class AccessoryDeviceList
         Next
         ' Accessories whose coordinates have no tile are then dropped from the list.
         RemoveOrphans()
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The search restarts after each removal because removing inside For Each would break the

@@ -54,7 +54,7 @@ Public Class Boxcar
     Private Sub DrawDebug(ByVal g As Graphics)
         ' The debug overlay is a centreline through three track points, plus two lines from the
         ' front point to half-width points at the middle, marking which end is the front.
-        Dim debugPen As Object = Pens.White
+        Dim debugPen As Pen = Pens.White
         Dim ta As Tracker = CreateAdjustedTracker(0.35)
         Dim tb As Tracker = CreateAdjustedTracker(0)
         Dim tc As Tracker = CreateAdjustedTracker(-0.35)

@@ -63,7 +63,7 @@ Public Class Crossing
         Return PathIsOccupied(p)
     End Function
 
-    Public Overrides Function ConnectedPath(ByVal d As Byte)
+    Public Overrides Function ConnectedPath(ByVal d As Byte) As Byte
         'return the path through which a segment with direction d is stitched to this track
         If d = PreviousDirection(1) Then Return 1
         If d = NextDirection(1) Then Return 1

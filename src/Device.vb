@@ -436,8 +436,8 @@ Public Class DeviceList
             device.UpdateDataLink()
         Next
     End Sub
-    Public Overridable Function Resolve(ByVal map As TileMap) As Object
-    End Function
+    Public Overridable Sub Resolve(ByVal map As TileMap)
+    End Sub
     Public Sub RestoreDefaults()
         For Each device As Device In Me.List
             device.RestoreDefaults()

@@ -27,8 +27,8 @@ Public Class LeftCurve
     ''' <summary>
     ''' These are offsets, in tiles, from the tile centre to the centre of the arc.
     ''' </summary>
-    Private Shared mCenterX() As Object = {-1.5, -0.5, 0.5, 1.5, 1.5, 0.5, -0.5, -1.5}
-    Private Shared mCenterY() As Object = {-0.5, -1.5, -1.5, -0.5, 0.5, 1.5, 1.5, 0.5}
+    Private Shared mCenterX() As Double = {-1.5, -0.5, 0.5, 1.5, 1.5, 0.5, -0.5, -1.5}
+    Private Shared mCenterY() As Double = {-0.5, -1.5, -1.5, -0.5, 0.5, 1.5, 1.5, 0.5}
 
 
     Public Overrides Function GetAngle(ByVal position As Double, ByVal path As Byte) As Double

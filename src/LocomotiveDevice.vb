@@ -201,8 +201,8 @@ Public Class LocomotiveDevice
 
     'device update
 
-    Private Shared mForwardFormat As Object = "Locomotive {0} Forward {1} Lights {2}"
-    Private Shared mReverseFormat As Object = "Locomotive {0} Reverse {1} Lights {2}"
+    Private Shared mForwardFormat As String = "Locomotive {0} Forward {1} Lights {2}"
+    Private Shared mReverseFormat As String = "Locomotive {0} Reverse {1} Lights {2}"
 
     Private mTargetVelocity As Double = 0.0#
     Private mTargetDirection As Double = 1.0#

@@ -62,7 +62,7 @@ Public Class LocomotiveDeviceList
 
     'device resolution
 
-    Public Overrides Function Resolve(ByVal map As TileMap) As Object
+    Public Overrides Sub Resolve(ByVal map As TileMap)
 
         ' Each device attaches to the locomotive standing on its track cell. The stock must be
         ' exactly Locomotive, so subclasses are rejected.
@@ -112,7 +112,7 @@ NextDevice:
         'remove orphans from device list
         RemoveOrphans()
 
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The search restarts after each removal because the list cannot change while a For Each runs

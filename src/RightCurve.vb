@@ -24,8 +24,8 @@ Public Class RightCurve
     End Property
 
     Private Shared mAngle() As Double = {90, 135, 180, 225, 270, 315, 0, 45}
-    Private Shared mCenterX() As Object = {1.5, 1.5, 0.5, -0.5, -1.5, -1.5, -0.5, 0.5}
-    Private Shared mCenterY() As Object = {-0.5, 0.5, 1.5, 1.5, 0.5, -0.5, -1.5, -1.5}
+    Private Shared mCenterX() As Double = {1.5, 1.5, 0.5, -0.5, -1.5, -1.5, -0.5, 0.5}
+    Private Shared mCenterY() As Double = {-0.5, 0.5, 1.5, 1.5, 0.5, -0.5, -1.5, -1.5}
 
 
     Public Overrides Function GetAngle(ByVal position As Double, ByVal path As Byte) As Double

@@ -317,7 +317,7 @@ Public Class RollingStock
         Return (mTracker.GetAdjustedCopy(distance))
     End Function
 
-    Public Function IsOnPath(ByVal path As Byte)
+    Public Function IsOnPath(ByVal path As Byte) As Boolean
         Return (mTracker.Path = path)
     End Function
 
@@ -456,12 +456,10 @@ Public Class RollingStock
 
         '-----------------------------------------------------------------
         'Draw the indicators.
-        Dim frontCoordinate As Point
-        Dim rearCoordinate As Point
         Dim frontBrush As SolidBrush
         Dim rearBrush As SolidBrush
-        Dim frontPen As Object
-        Dim rearPen As Object
+        Dim frontPen As Pen
+        Dim rearPen As Pen
 
         'Figure out if and where to draw the coupler indicators.
         If mFrontCoupler.RemoteCoupler Is Nothing = False Then
@@ -717,7 +715,7 @@ Public Class StockList
     ''' track there, the track is a bumper, or it is already occupied. Each placement couples both
     ''' sides, so a pair links when the second of the two is placed, whatever the list order.
     ''' </summary>
-    Public Function Resolve(ByVal map As TileMap)
+    Public Sub Resolve(ByVal map As TileMap)
         'Attach the rolling stock to the tracks of the map's grid.
         Dim t As Track
         Dim r As RollingStock
@@ -748,14 +746,14 @@ Public Class StockList
         ' Runs after the loop so skipped cars are removed without changing the list while it is
         ' being enumerated.
         RemoveOrphans()
-    End Function
+    End Sub
 
 
     ''' <summary>
     ''' Only cars whose exact type is Locomotive are checked; subclasses are not. The unused address
     ''' is found before the device is added to the list.
     ''' </summary>
-    Public Function CheckForMissingDevices()
+    Public Sub CheckForMissingDevices()
         For Each r As RollingStock In List
             If r.GetType Is GetType(Locomotive) Then
                 Dim l As Locomotive
@@ -769,7 +767,7 @@ Public Class StockList
                 End If
             End If
         Next
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The search restarts after each removal because the list cannot be changed inside a For Each.

@@ -34,7 +34,7 @@ Public Class SensorDeviceList
 
     'device resolution
 
-    Public Overrides Function Resolve(ByVal map As TileMap) As Object
+    Public Overrides Sub Resolve(ByVal map As TileMap)
 
         Dim targetClass As System.Type = GetType(Track)
         Dim device As SensorDevice
@@ -70,7 +70,7 @@ NextDevice:
         'remove orphans from device list
         RemoveOrphans()
 
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The search restarts after each removal because the list cannot change while a For Each runs

@@ -16,7 +16,7 @@ Public Class Tile
     ''' Indexed by the direction passed to GetNextTile. Each entry holds the bits of that neighbour
     ''' which touch this tile, and these are cleared when this tile drops a feature.
     ''' </summary>
-    Private mRemovalMask() = New Object() {3, 1, 9, 8, 12, 4, 6, 2}
+    Private mRemovalMask() As Integer = {3, 1, 9, 8, 12, 4, 6, 2}
 
     Public Property Accessory() As AccessoryDevice
       Get
@@ -338,9 +338,7 @@ Public Class Tile
 
     Public Function GetCartesian() As Point
       ' For example, with a 32 x 16 tile, coordinate (3, 2) maps to (96, 32).
-      Dim w As Object = mCoord.X * TileMapView.mTileDX
-      Dim h As Object = mCoord.Y * TileMapView.mTileDY
-      Return New Point(CType(w, Integer), CType(h, Integer))
+      Return New Point(mCoord.X * TileMapView.mTileDX, mCoord.Y * TileMapView.mTileDY)
     End Function
 
     Public Sub SetTrackIndex(ByVal index As Byte)

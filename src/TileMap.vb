@@ -35,7 +35,7 @@ Public Class TileMap
         Return mConnections(tile.Track.TileIndex)
     End Function
     Private Function IsConnected(ByVal x As Integer, ByVal y As Integer, ByVal d As Byte) As Boolean
-        Dim c As Object = GetConnections(mTile(x, y))
+        Dim c As Byte = GetConnections(mTile(x, y))
         Return (c And (1 << d)) <> 0
     End Function
     ''' <summary>
@@ -209,8 +209,8 @@ Public Class TileMap
     ''' (+1,0) against 6 (-1,0). Any b not exactly one step from a, including a = b, gives -1.
     ''' </summary>
     Public Function GetDirection(ByVal a As Point, ByVal b As Point) As Integer
-        Dim dx As Object = b.X - a.X
-        Dim dy As Object = b.Y - a.Y
+        Dim dx As Integer = b.X - a.X
+        Dim dy As Integer = b.Y - a.Y
         If ((dx = 0) And (dy = +1)) Then Return 0
         If ((dx = +1) And (dy = +1)) Then Return 1
         If ((dx = +1) And (dy = +0)) Then Return 2
@@ -267,21 +267,21 @@ Public Class TileMap
         If (Not ValidTileCoordinate(b)) Then Return False
 
         ' find direction between pts (tile coordinates)
-        Dim da As Object = GetDirection(a, b)
-        Dim db As Object = GetDirection(b, a)
+        Dim da As Integer = GetDirection(a, b)
+        Dim db As Integer = GetDirection(b, a)
 
         ' validate direction
         If (da < 0) Then Return False
         If (db < 0) Then Return False
 
         ' setup new connection
-        Dim ca As Object = GetConnections(mTile(a.X, a.Y)) Or (1 << CType(da, Integer))
-        Dim cb As Object = GetConnections(mTile(b.X, b.Y)) Or (1 << CType(db, Integer))
+        Dim ca As Integer = GetConnections(mTile(a.X, a.Y)) Or (1 << da)
+        Dim cb As Integer = GetConnections(mTile(b.X, b.Y)) Or (1 << db)
 
         ' lookup connection type index
         Dim i As Integer
-        Dim ia As Object = -1
-        Dim ib As Object = -1
+        Dim ia As Integer = -1
+        Dim ib As Integer = -1
         ' Only combinations listed in mConnections are accepted. Example: a=(5,5), b=(6,5) gives
         ' da=2, db=6; an empty a becomes 4 (index 35) and b gains bit 6 (index 39 if it was
         ' empty). Linking (4,5) later makes a 4 Or 64 = 68, index 27, a straight piece. A leg that
@@ -354,21 +354,21 @@ Public Class TileMap
         If (Not ValidTileCoordinate(b)) Then Return False
 
         ' find direction between pts (tile coordinates)
-        Dim da As Object = GetDirection(a, b)
-        Dim db As Object = GetDirection(b, a)
+        Dim da As Integer = GetDirection(a, b)
+        Dim db As Integer = GetDirection(b, a)
 
         ' validate direction
         If (da < 0) Then Return False
         If (db < 0) Then Return False
 
         ' setup new connection
-        Dim ca As Object = GetConnections(mTile(a.X, a.Y)) And (Not (1 << CType(da, Integer)))
-        Dim cb As Object = GetConnections(mTile(b.X, b.Y)) And (Not (1 << CType(db, Integer)))
+        Dim ca As Integer = GetConnections(mTile(a.X, a.Y)) And (Not (1 << da))
+        Dim cb As Integer = GetConnections(mTile(b.X, b.Y)) And (Not (1 << db))
 
         ' lookup connection type index
         Dim i As Integer
-        Dim ia As Object = -1
-        Dim ib As Object = -1
+        Dim ia As Integer = -1
+        Dim ib As Integer = -1
         ' Clearing a bit that is not set leaves the combination unchanged, so disconnecting toward
         ' a side with no leg still succeeds. A result with no entry, such as one leg taken off a
         ' four-leg shape, returns False with both tiles unchanged.

@@ -51,8 +51,8 @@ Public Class TileMapView
     'Summary
     ' Converts map coordinates to pixel points.
     Public Function TileCoordinateToCartesian(ByVal h As Point) As Point
-        Dim x As Object
-        Dim y As Object
+        Dim x As Integer
+        Dim y As Integer
         Dim p As Point
 
         ' Tile (X, Y) is centred at (X * mTileDX, Y * mTileDY) in buffer coordinates; at zoom 2,
@@ -87,7 +87,7 @@ Public Class TileMapView
         Return h
     End Function
 
-    Private Function GetCartesianDistanceBetweenTileCoordinates(ByVal h1 As Point, ByVal h2 As Point)
+    Private Function GetCartesianDistanceBetweenTileCoordinates(ByVal h1 As Point, ByVal h2 As Point) As Double
         Dim p1 As Point = TileCoordinateToCartesian(h1)
         Dim p2 As Point = TileCoordinateToCartesian(h2)
         Dim dx As Double = p2.X - p1.X
@@ -97,7 +97,7 @@ Public Class TileMapView
 
     Private Sub SetDragP2(ByVal x As Integer, ByVal y As Integer)
         Dim h1, h2, selected As Point
-        Dim value, min As Object
+        Dim value, min As Double
         Dim direction As Byte
 
         h1 = CartesianToTileCoordinate(New Point(mDragP1.X, mDragP1.Y))
@@ -174,9 +174,9 @@ Public Class TileMapView
             Dim c2 As Point = Me.TileCoordinateToCartesian(p2)
             Dim c3 As Point = Me.TileCoordinateToCartesian(p3)
 
-            Dim d1 As Object = DistanceToLine(c1, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
-            Dim d2 As Object = DistanceToLine(c2, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
-            Dim d3 As Object = DistanceToLine(c3, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
+            Dim d1 As Double = DistanceToLine(c1, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
+            Dim d2 As Double = DistanceToLine(c2, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
+            Dim d3 As Double = DistanceToLine(c3, mDragP1.X, mDragP1.Y, mDragP2.X, mDragP2.Y)
 
             If (d1 < d2 And d1 < d3) Then
                 If (mDragMode = DRAGMODEENUM.ROADS) Then mTileMap.ConnectRoads(tmp, p1) Else mTileMap.ConnectTrack(tmp, p1)
@@ -1431,8 +1431,8 @@ Public Class TileMapView
     ' Summary
     ' Requests an update of the region of screen centered on the coordinate specifed.
     Public Sub InvalidateFromTileCoordinate(ByVal p As Point, ByVal r As Double)
-        Dim x As Object
-        Dim y As Object
+        Dim x As Integer
+        Dim y As Integer
 
         x = p.X * mTileDX
         y = p.Y * mTileDY

@@ -77,7 +77,7 @@ Public MustInherit Class Track
     ''' Maps the direction a neighbour arrives from to one of this piece's paths. A plain piece has
     ''' only path 0, so every direction maps there.
     ''' </summary>
-    Public Overridable Function ConnectedPath(ByVal d As Byte)
+    Public Overridable Function ConnectedPath(ByVal d As Byte) As Byte
         Return 0
     End Function
 

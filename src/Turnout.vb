@@ -77,7 +77,7 @@ Public MustInherit Class Turnout
     ''' 1. The shared end then feeds the straight route. When set curved, the shared end also leads
     ''' to path 1.
     ''' </summary>
-    Public Overrides Function ConnectedPath(ByVal d As Byte)
+    Public Overrides Function ConnectedPath(ByVal d As Byte) As Byte
         'return the path through which a segment with direction d is stitched to this track
         If Device Is Nothing Then
             'devices list is incomplete so disable turnout

@@ -30,7 +30,7 @@ Public Class TurnoutDeviceList
 
     'device resolution
 
-    Public Overrides Function Resolve(ByVal map As TileMap) As Object
+    Public Overrides Sub Resolve(ByVal map As TileMap)
 
         Dim targetClass As System.Type = GetType(Turnout)
         Dim device As TurnoutDevice
@@ -77,7 +77,7 @@ NextDevice:
         'remove orphans from device list
         RemoveOrphans()
 
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The search restarts after each removal because the list cannot change while a For Each runs
