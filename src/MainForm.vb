@@ -717,9 +717,9 @@ Public Class MainForm
         ' stays open only while the building tool is the active drag mode and hides as soon as any
         ' other tool is chosen.
         If (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BUILDING) Then
-            Me.mBuildingPalette.Show()
+            mBuildingPalette.Show()
         Else
-            Me.mBuildingPalette.Hide()
+            mBuildingPalette.Hide()
         End If
 
 
@@ -920,19 +920,15 @@ Public Class MainForm
         ' Abbreviate the full file name s to:
         ' drive:\parent\child\...\parent\child
 
-        Dim pValue As String = s.IndexOf(Path.VolumeSeparatorChar)
-        If (pValue > 0) Then
+        Dim colon As Integer = s.IndexOf(Path.VolumeSeparatorChar)
+        If (colon > 0) Then
             Dim i As Integer = s.LastIndexOf(Path.DirectorySeparatorChar)
             If (i > 0) Then i = s.LastIndexOf(Path.DirectorySeparatorChar, i - 1)
             If (i > 0) Then i = s.LastIndexOf(Path.DirectorySeparatorChar, i - 1)
             ' i must lie past the root separator, otherwise the "..." would replace nothing and
             ' the path is left alone.
-            If (i > 0 AndAlso i > pValue + 1) Then
-                Dim s1 As String = String.Copy(s)
-                Dim s2 As String = String.Copy(s)
-                s1 = s1.Substring(0, pValue + 2)
-                s2 = s2.Substring(i)
-                s = s1 + "..." + s2
+            If (i > 0 AndAlso i > colon + 1) Then
+                s = s.Substring(0, colon + 2) + "..." + s.Substring(i)
             End If
         End If
 

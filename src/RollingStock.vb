@@ -458,8 +458,6 @@ Public Class RollingStock
         'Draw the indicators.
         Dim frontBrush As SolidBrush
         Dim rearBrush As SolidBrush
-        Dim frontPen As Pen
-        Dim rearPen As Pen
 
         'Figure out if and where to draw the coupler indicators.
         If mFrontCoupler.RemoteCoupler Is Nothing = False Then
@@ -469,9 +467,8 @@ Public Class RollingStock
             'Convert to screen coordinates.
             Dim center As Point = t1.GetCartesian
 
-            'Setup brushes and pen styles
+            'Setup the brush
             frontBrush = New SolidBrush(Color.FromArgb(128, 0, 0, 0)) 'Partially transparent black.
-            frontPen = Pens.White
 
 
             'Draw the indicator. Note: this is getting drawn twice for each coupler, once for each track.
@@ -479,7 +476,7 @@ Public Class RollingStock
 
             r = TileMapView.mIndicatorRadius
             g.FillEllipse(frontBrush, center.X - r, center.Y - r, r * 2, r * 2)
-            g.DrawEllipse(frontPen, center.X - r, center.Y - r, r * 2, r * 2)
+            g.DrawEllipse(Pens.White, center.X - r, center.Y - r, r * 2, r * 2)
             frontBrush.Dispose()
 
         End If
@@ -492,16 +489,15 @@ Public Class RollingStock
             'Convert to screen coordinates.
             Dim center As Point = t1.GetCartesian
 
-            'Setup brushes and pen styles
+            'Setup the brush
             rearBrush = New SolidBrush(Color.FromArgb(128, 0, 0, 0)) 'Partially transparent black.
-            rearPen = Pens.White
 
             'Draw the indicator. Note: this is getting drawn twice for each coupler, once for each track.
             Dim r As Integer
 
             r = TileMapView.mIndicatorRadius
             g.FillEllipse(rearBrush, center.X - r, center.Y - r, r * 2, r * 2)
-            g.DrawEllipse(rearPen, center.X - r, center.Y - r, r * 2, r * 2)
+            g.DrawEllipse(Pens.White, center.X - r, center.Y - r, r * 2, r * 2)
             rearBrush.Dispose()
         End If
     End Sub

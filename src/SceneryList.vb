@@ -34,7 +34,7 @@ Public Class SceneryList
             If Not targetTile Is Nothing Then
                 If item.GetType Is GetType(Building) Then targetTile.mBuilding = CType(item, Building)
                 If item.GetType Is GetType(Label) Then targetTile.Label = CType(item, Label)
-                If item.GetType Is GetType(Trees) Then Dim treesItem As Trees = CType(item, Trees) : targetTile.mTrees = treesItem.Index
+                If item.GetType Is GetType(Trees) Then targetTile.mTrees = CType(item, Trees).Index
                 ' A road sets both the road index and the car bit mask.
                 If item.GetType Is GetType(Road) Then Dim roadItem As Road = CType(item, Road) : targetTile.mRoads = roadItem.Index : targetTile.mCars = roadItem.Cars
                 If item.GetType Is GetType(Water) Then

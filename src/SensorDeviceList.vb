@@ -141,7 +141,7 @@ NextDevice:
 
         For [module] = 1 To MAX_MODULE_NUMBER
             If Not mModuleActive([module]) Then GoTo NextModule
-            [Global].DataLink.SendCommand(CByte(DATALINK_CDH_RECVSEN7 + CInt([module])))
+            [Global].DataLink.SendCommand(CByte(DATALINK_CDH_RECVSEN7 + [module]))
             mModuleData([module]) = [Global].DataLink.RecvResponse
             ' If the link drops here, the remaining modules keep the 0 set by ClearSensorModules,
             ' so their sensors read inactive.

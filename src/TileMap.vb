@@ -799,7 +799,6 @@ Public Class TileMap
 
             ' deserialize string into global.layout object
             Dim xs As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(Layout))
-            Dim sr As New System.IO.StringReader(Value)
             Dim stream As New System.IO.MemoryStream()
             Dim writer As New System.IO.StreamWriter(stream)
             writer.Write(Value)

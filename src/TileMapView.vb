@@ -542,9 +542,8 @@ Public Class TileMapView
     Public Function LoadBitmap(ByVal name As String) As Bitmap
         Dim stream As Stream
         Dim g As Graphics
-        Dim result As Bitmap
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
-        Dim assemblyName As String = asm.GetName().Name.ToString()
+        Dim assemblyName As String = asm.GetName().Name
 
         ' Resources are read from the entry assembly as "AssemblyName.file", so the sheets must be
         ' embedded in the executable. A missing resource returns Nothing and the Bitmap
@@ -562,16 +561,14 @@ Public Class TileMapView
         source.Dispose()
         stream.Close()
 
-        result = target
-        Return result
+        Return target
     End Function
 
     Public Function LoadBitmap2(ByVal name As String, ByVal w As Integer, ByVal h As Integer, ByVal hq As Boolean) As Bitmap
         Dim stream As Stream
         Dim g As Graphics
-        Dim result As Bitmap
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
-        Dim assemblyName As String = asm.GetName().Name.ToString()
+        Dim assemblyName As String = asm.GetName().Name
 
         stream = asm.GetManifestResourceStream(assemblyName + "." + name)
 
@@ -596,8 +593,7 @@ Public Class TileMapView
         source.Dispose()
         stream.Close()
 
-        result = target
-        Return result
+        Return target
     End Function
 
 #End Region
@@ -728,11 +724,8 @@ Public Class TileMapView
         tmp.X = p.X - tmp.Width / 2
         tmp.Y = p.Y - tmp.Height / 2
 
-        Dim dx As Integer = mTileDX / 8
-        Dim dy As Integer = mTileDY / 8
-
-        dx = mTileZoom + 1
-        dy = mTileZoom + 1
+        Dim dx As Integer = mTileZoom + 1
+        Dim dy As Integer = mTileZoom + 1
 
         ' Shadow first, offset zoom + 1 px down-right, then the body over it.
         g.FillRectangle(New SolidBrush(Color.Black), tmp.X + dx, tmp.Y + dy, tmp.Width, tmp.Height)
@@ -1084,14 +1077,9 @@ Public Class TileMapView
 
                 a = currentTile.GetCartesian()
 
-                Dim ix = Y Mod 4
-                Dim iy = X Mod 4
-
-                Dim randomIndex As Integer = ix * 4 + iy
-
                 ' Picks one of the 16 cells of a 4x4 variant sheet from the tile's mChaos value,
                 ' so a tile looks the same on every redraw while mChaos is unchanged.
-                randomIndex = currentTile.mChaos Mod 16
+                Dim randomIndex As Integer = currentTile.mChaos Mod 16
 
                 Dim deep As Integer
                 Dim water As Integer
@@ -1543,9 +1531,6 @@ Public Class TileMapView
             max = mVScroll.Maximum - mVScroll.LargeChange
             If (max < 0) Then max = 0
             If (value > max) Then mVScroll.Value = max
-
-            Dim g As Graphics = Graphics.FromImage(mBuffer)
-            g.Dispose()
         End If
 
     End Sub

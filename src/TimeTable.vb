@@ -79,7 +79,7 @@ Public class TimeTable
   Private Sub CheckEvents()
     If mCurrentEvent < mEvents.Count Then
       Dim anEvent As TimeTableEvent
-      anEvent = CType(mEvents.Item(mCurrentEvent), TimeTableEvent)
+      anEvent = mEvents.Item(mCurrentEvent)
       If anEvent Is Nothing Then
         Exit Sub
       End If
@@ -95,7 +95,7 @@ Public class TimeTable
         If mCurrentEvent >= mEvents.Count Then
           Exit Sub
         End If
-        anEvent = CType(mEvents.Item(mCurrentEvent), TimeTableEvent)
+        anEvent = mEvents.Item(mCurrentEvent)
       End While
     Else
       ' Every event has been triggered, so the clock only waits for each one to finish its
@@ -232,7 +232,7 @@ Public Class TimeTableEvent
   Public ReadOnly Property Status() As String
     Get
       ' The enum value indexes mStatusStrings, so both must keep the same order.
-      Return CType(mStatusStrings.GetValue(CType(mStatus, Integer)), String)
+      Return mStatusStrings(mStatus)
     End Get
   End Property
 
@@ -394,7 +394,7 @@ Public Class TimeTableEvent
         OnComplete()
       Else
         Dim aCommand As Command
-        aCommand = CType(CommandList.Item(mActiveCommand), Command)
+        aCommand = CommandList.Item(mActiveCommand)
         ' A command that returns False is retried on the next 100 ms tick. The event moves on
         ' only after it succeeds.
         If aCommand.Execute() Then

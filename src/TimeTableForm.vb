@@ -290,11 +290,9 @@ Public Class TimeTableForm
 
 
     Private Sub mMainMenuEvent_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMainMenuEvent.Popup
-        Dim focusedItem As Boolean
         Dim singleItemSelected As Boolean
         Dim hasPower As Boolean
 
-        focusedItem = Not (mEvents.FocusedItem Is Nothing)
         hasPower = [Global].Layout.HasPower
         singleItemSelected = (mEvents.SelectedItems.Count = 1)
 
@@ -312,11 +310,9 @@ Public Class TimeTableForm
     End Sub
 
     Private Sub mEventsMenu_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mEventsMenu.Popup
-        Dim focusedItem As Boolean
         Dim singleItemSelected As Boolean
         Dim hasPower As Boolean
 
-        focusedItem = Not (mEvents.FocusedItem Is Nothing)
         hasPower = [Global].Layout.HasPower
         singleItemSelected = (mEvents.SelectedItems.Count = 1)
 
@@ -408,10 +404,6 @@ Public Class TimeTableForm
     Private Sub mTimeTableGuiTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mTimeTableGuiTimer.Tick
         ' No repaints.
         mTimeTableGuiTimer.Stop()
-
-        Dim hasPower As Boolean
-
-        hasPower = [Global].Layout.HasPower
 
         ' Update communication status.
         If [Global].DataLink.IsConnected = False Then

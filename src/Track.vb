@@ -98,11 +98,10 @@ Public MustInherit Class Track
             Return Nothing
         End If
 
-        Dim t As New Tile(X, Y)
         Dim tn As Track
         Dim n As Tile
         Dim c As Point
-        c = Tile.mTileMap.GetNextTileCoordinate(t.mCoord, d)
+        c = Tile.mTileMap.GetNextTileCoordinate(New Point(X, Y), d)
         n = Tile.mTileMap.GetTile(c.X, c.Y)
         ' An end that faces the map edge or a tile without track leads nowhere.
         If n Is Nothing OrElse n.Track Is Nothing Then Return Nothing
@@ -132,11 +131,10 @@ Public MustInherit Class Track
             Return Nothing
         End If
 
-        Dim t As New Tile(X, Y)
         Dim tn As Track
         Dim n As Tile
         Dim c As Point
-        c = Tile.mTileMap.GetNextTileCoordinate(t.mCoord, d)
+        c = Tile.mTileMap.GetNextTileCoordinate(New Point(X, Y), d)
         n = Tile.mTileMap.GetTile(c.X, c.Y)
         ' An end that faces the map edge or a tile without track leads nowhere.
         If n Is Nothing OrElse n.Track Is Nothing Then Return Nothing
