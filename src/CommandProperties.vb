@@ -9,12 +9,12 @@ Public Class CommandProperties
     End Sub
 
     Private Sub CommandProperties_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim hp As Boolean = [Global].Layout.HasPower
+        Dim hasPower As Boolean = [Global].Layout.HasPower
 
         ' With power on, only Cancel remains, so the dialog closes without writing anything back.
-        ButtonOK.Visible = Not hp
+        ButtonOK.Visible = Not hasPower
         Dim str As String = "Command Properties"
-        If hp Then
+        If hasPower Then
             str = str & " [Read Only]"
         End If
         Me.Text = str
@@ -37,10 +37,10 @@ Public Class CommandProperties
         ComboBoxFunction.SelectedItem = mCommand.Function
         TextBoxData.Text = mCommand.Data
 
-        ComboBoxDevice.Enabled = Not hp
-        NumericUpDownAddress.Enabled = Not hp
-        ComboBoxFunction.Enabled = Not hp
-        TextBoxData.Enabled = Not hp And DataBoxEnabled()
+        ComboBoxDevice.Enabled = Not hasPower
+        NumericUpDownAddress.Enabled = Not hasPower
+        ComboBoxFunction.Enabled = Not hasPower
+        TextBoxData.Enabled = Not hasPower And DataBoxEnabled()
     End Sub
 
     Private Function DataBoxEnabled() As Boolean
@@ -76,7 +76,7 @@ Public Class CommandProperties
         End If
     End Sub
 
-    Private Sub ComboBoxDevice_SelectedIndexChanged1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxDevice.SelectedIndexChanged
+    Private Sub ComboBoxDevice_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxDevice.SelectedIndexChanged
 
         ' Load the dropdown list with all possible functions for the selected device.
         ComboBoxFunction.Items.Clear()
@@ -114,15 +114,15 @@ Public Class CommandProperties
 
     End Sub
 
-    Private Sub ComboBoxFunction_SelectedIndexChanged1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxFunction.SelectedIndexChanged
+    Private Sub ComboBoxFunction_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxFunction.SelectedIndexChanged
         ' When the function is changed, if the data box needs to be disabled, set it to blank.
-        Dim hp As Boolean = [Global].Layout.HasPower
+        Dim hasPower As Boolean = [Global].Layout.HasPower
 
         If DataBoxEnabled() Then
             ' Each function change restarts the data at "0". A stored value survives only because
             ' Load sets the text after the function.
             TextBoxData.Text = "0"
-            TextBoxData.Enabled = Not hp
+            TextBoxData.Enabled = Not hasPower
         Else
             TextBoxData.Text = Nothing
             TextBoxData.Enabled = False

@@ -25,7 +25,7 @@ Public Class DeviceProperties
 #Region " Form related actions "
 
     'form load
-    Private Sub TurnoutProperties_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DeviceProperties_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The control allows 0 to 255, and an address outside that range makes this assignment
         ' throw.
         NumericUpDownAddress.Value = mDevice.Address

@@ -89,7 +89,7 @@ Public Class MainForm
 #End Region
 
     'Sets Up the TileMapView and InitializeComponent of Tile and TimeTable Forms
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LiveUpdate.CreateCurrentVersion()
         mTileMap = New TileMap()       ' Create a new tile map.
         mTileMapView.AttachMap(mTileMap)    ' Attach the tilemap to the map view class
@@ -126,7 +126,7 @@ Public Class MainForm
     End Sub
 
     'Handles the main form layout
-    Private Sub Form1_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles MyBase.Layout
+    Private Sub MainForm_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles MyBase.Layout
         ' Panel1 is not docked, so it is placed here by hand to fill the space between the toolbar
         ' and the status bar.
         Panel1.Top = ToolBar1.Height
@@ -136,7 +136,7 @@ Public Class MainForm
     End Sub
 
     'Ask about saving changes before closing the program
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Not SaveChanges() Then
             e.Cancel = True
         End If
@@ -231,16 +231,16 @@ Public Class MainForm
         ToolBarToolsLabels.Visible = Not [Global].Layout.HasPower
         ToolBarToolsBulldozer.Visible = Not [Global].Layout.HasPower
 
-        ToolBarToolsPointer.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.POINTER)
-        ToolBarToolsTrack.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TRACK)
-        ToolBarToolsBuilding.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BUILDING)
-        ToolBarToolsRoads.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.ROADS)
-        ToolBarToolsCars.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.CARS)
-        ToolBarToolsWater.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.WATER)
-        ToolBarToolsDeepWater.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.DEEP_WATER)
-        ToolBarToolsTrees.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TREES)
-        ToolBarToolsLabels.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.LABELS)
-        ToolBarToolsBulldozer.Pushed = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BULLDOZER)
+        ToolBarToolsPointer.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.POINTER)
+        ToolBarToolsTrack.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TRACK)
+        ToolBarToolsBuilding.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BUILDING)
+        ToolBarToolsRoads.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.ROADS)
+        ToolBarToolsCars.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.CARS)
+        ToolBarToolsWater.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.WATER)
+        ToolBarToolsDeepWater.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.DEEP_WATER)
+        ToolBarToolsTrees.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TREES)
+        ToolBarToolsLabels.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.LABELS)
+        ToolBarToolsBulldozer.Pushed = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BULLDOZER)
 
     End Sub
     'When title bar is updating, check to see if communication with the controller has been established
@@ -419,61 +419,61 @@ Public Class MainForm
 
     'Pointer tool used under edit path, in tool menu box select pointer
     Private Sub OnToolsPointer()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.POINTER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.POINTER
         UpdateAll()
     End Sub
 
     'Under the edit path you select the Tools menu and then use the track tool.
     Private Sub OnToolsTrack()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TRACK
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TRACK
         UpdateAll()
     End Sub
 
     'Under the edit path you select the Tools menu and then use the building tool
     Private Sub OnToolsBuilding()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BUILDING
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BUILDING
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tools menu and then use the roads tool
     Private Sub OnToolsRoads()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.ROADS
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.ROADS
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tools menu and then use the car tool
     Private Sub OnToolsCars()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.CARS
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.CARS
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tool menu and then use the water tool
     Private Sub OnToolsWater()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.WATER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.WATER
         UpdateAll()
     End Sub
 
     'Selects the deepwater tool
     Private Sub OnToolsDeepWater()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.DEEP_WATER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.DEEP_WATER
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tool menu and then use the trees tool
     Private Sub OnToolsTrees()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TREES
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TREES
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tool menu and then use the label tool
     Private Sub OnToolsLabels()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.LABELS
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.LABELS
         UpdateAll()
     End Sub
 
     'Under the edit path you select the tool menu and then use the bulldozer tool
     Private Sub OnToolsBulldozer()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BULLDOZER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BULLDOZER
         UpdateAll()
     End Sub
 #End Region
@@ -594,7 +594,7 @@ Public Class MainForm
         [Global].Layout.PowerOn()
         ' Power on and power off both reset the tool to the pointer, so no drawing tool stays
         ' active while its button is hidden.
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.POINTER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.POINTER
         UpdateAll()
     End Sub
 
@@ -602,7 +602,7 @@ Public Class MainForm
     'The current tool is set back to the pointer tool
     Private Sub OnSystemPowerOff()
         [Global].Layout.PowerOff()
-        mTileMapView.DragMode = tilemapview.DRAGMODEENUM.POINTER
+        mTileMapView.DragMode = TileMapView.DRAGMODEENUM.POINTER
         UpdateAll()
     End Sub
 
@@ -716,7 +716,7 @@ Public Class MainForm
         ' This runs after every toolbar click, whichever button was pressed. The building palette
         ' stays open only while the building tool is the active drag mode and hides as soon as any
         ' other tool is chosen.
-        If (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BUILDING) Then
+        If (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BUILDING) Then
             mBuildingPalette.Show()
         Else
             mBuildingPalette.Hide()
@@ -841,12 +841,12 @@ Public Class MainForm
 
     End Sub
 
-    Private Sub MenuItemSystemStopClock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemSystemStartClock.Click
+    Private Sub MenuItemSystemStartClock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemSystemStartClock.Click
         OnSystemStartClock()
 
     End Sub
 
-    Private Sub MenuItemSystemStopClock_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemSystemStopClock.Click
+    Private Sub MenuItemSystemStopClock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemSystemStopClock.Click
         OnSystemStopClock()
 
     End Sub
@@ -870,15 +870,15 @@ Public Class MainForm
     End Sub
 
     Private Sub MenuItemEditTools_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemEditTools.Popup
-        MenuItemToolsPointer.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.POINTER)
-        MenuItemToolsTrack.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TRACK)
-        MenuItemToolsBuilding.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BUILDING)
-        MenuItemToolsRoads.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.ROADS)
-        MenuItemToolsCars.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.CARS)
-        MenuItemToolsWater.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.WATER)
-        MenuItemToolsTrees.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.TREES)
-        MenuItemToolsLabels.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.LABELS)
-        MenuItemToolsBulldozer.Checked = (mTileMapView.DragMode = tilemapview.DRAGMODEENUM.BULLDOZER)
+        MenuItemToolsPointer.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.POINTER)
+        MenuItemToolsTrack.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TRACK)
+        MenuItemToolsBuilding.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BUILDING)
+        MenuItemToolsRoads.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.ROADS)
+        MenuItemToolsCars.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.CARS)
+        MenuItemToolsWater.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.WATER)
+        MenuItemToolsTrees.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.TREES)
+        MenuItemToolsLabels.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.LABELS)
+        MenuItemToolsBulldozer.Checked = (mTileMapView.DragMode = TileMapView.DRAGMODEENUM.BULLDOZER)
     End Sub
 
     Private Sub MenuItemView_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemView.Popup
@@ -1011,7 +1011,7 @@ Public Class MainForm
     End Sub
 
     ' Print the view!
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles mPrintDocument.PrintPage
+    Private Sub mPrintDocument_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles mPrintDocument.PrintPage
         ' The view is drawn inside the page margins set through Page Setup.
         mTileMapView.Print(e.Graphics, e.MarginBounds)
     End Sub

@@ -21,20 +21,20 @@ Public Class ThrottleForm
     Private mRefreshing As Boolean
 
     'form load
-    Private Sub Throttle_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ThrottleForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
     'form is closing
-    Private Sub Throttle_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub ThrottleForm_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         'make sure it is not unloaded but just hidden
         e.Cancel = True
         ' The same instance is reused on the next Show, so the chosen address survives.
         Me.Hide()
     End Sub
 
-    'trackbar1 effects one train
-    Private Sub TrackBar1_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBarVelocity.Scroll
+    'the velocity trackbar affects one train
+    Private Sub TrackBarVelocity_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBarVelocity.Scroll
         Dim address As Integer
         ' The address is limited to 1..80 by NumericUpDownAddress.
         address = CInt(NumericUpDownAddress.Value)

@@ -47,7 +47,7 @@ Public Class RunTests
         ' Full speed east, over the sensor, until the bumper stops the train.
         Dim start As Point = P.Ui(Function() device.Locomotive.GetCartesian())
         P.Ui(Sub() throttle.TrackBarVelocity.Value = 14)
-        P.Handler(throttle, "TrackBar1_Scroll")
+        P.Handler(throttle, "TrackBarVelocity_Scroll")
         Assert.Equal(14.0, device.Velocity)
         ProgramFixture.WaitUntil(Function() P.Ui(Function() device.Locomotive.GetCartesian()) <> start)
         If P.Ui(Function() device.Locomotive.GetCartesian()).X < start.X Then P.Ui(Sub() throttle.ButtonDirection.PerformClick())
