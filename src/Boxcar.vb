@@ -35,13 +35,13 @@ Public Class Boxcar
             Dim dx As Double = b.X - a.X
             Dim dy As Double = b.Y - a.Y
             Dim angle As Double = Math.Atan2(dy, dx)
-            Dim angle45 As Double = angle - (Math.PI / 2)
-            Dim angle135 As Double = angle + (Math.PI / 2)
+            Dim angleMinus90 As Double = angle - (Math.PI / 2)
+            Dim anglePlus90 As Double = angle + (Math.PI / 2)
             Dim radius As Double = Width()
-            Dim c As New Point(a.X + (radius * Math.Cos(angle45)), a.Y + (radius * Math.Sin(angle45)))
-            Dim d As New Point(a.X + (radius * Math.Cos(angle135)), a.Y + (radius * Math.Sin(angle135)))
-            Dim e As New Point(b.X + (radius * Math.Cos(angle45)), b.Y + (radius * Math.Sin(angle45)))
-            Dim f As New Point(b.X + (radius * Math.Cos(angle135)), b.Y + (radius * Math.Sin(angle135)))
+            Dim c As New Point(a.X + (radius * Math.Cos(angleMinus90)), a.Y + (radius * Math.Sin(angleMinus90)))
+            Dim d As New Point(a.X + (radius * Math.Cos(anglePlus90)), a.Y + (radius * Math.Sin(anglePlus90)))
+            Dim e As New Point(b.X + (radius * Math.Cos(angleMinus90)), b.Y + (radius * Math.Sin(angleMinus90)))
+            Dim f As New Point(b.X + (radius * Math.Cos(anglePlus90)), b.Y + (radius * Math.Sin(anglePlus90)))
             Dim p() As Point = {c, e, f, d}
             g.FillPolygon(GetFillBrush(), p)
             g.DrawPolygon(Pens.White, p)

@@ -31,9 +31,9 @@ Public Class CommandList
     ''' </summary>
     Public Sub MoveUp(ByVal index As Integer)
         If index > 0 Then
-            Dim otem As Command = Me(index)
+            Dim item As Command = Me(index)
             Me.List.RemoveAt(index)
-            Me.List.Insert(index - 1, otem)
+            Me.List.Insert(index - 1, item)
         End If
     End Sub
 
@@ -43,9 +43,9 @@ Public Class CommandList
     ''' </summary>
     Public Sub MoveDown(ByVal index As Integer)
         If index < Me.List.Count - 1 Then
-            Dim otem As Command = Me(index)
+            Dim item As Command = Me(index)
             Me.List.RemoveAt(index)
-            Me.List.Insert(index + 1, otem)
+            Me.List.Insert(index + 1, item)
         End If
     End Sub
 

@@ -116,8 +116,8 @@ Public Class [Global]
         Dim values(9) As String
         Dim count As Integer = 1
         values(0) = s
-        For loop1 As Integer = 0 To 9
-            Dim test As String = GetMRU(loop1)
+        For slot As Integer = 0 To 9
+            Dim test As String = GetMRU(slot)
             ' A case-sensitive match drops the old copy, so A,B,C plus B gives B,A,C; with ten
             ' entries, adding a new file drops the tenth.
             If String.Compare(s, test) <> 0 AndAlso count < 10 Then
@@ -125,8 +125,8 @@ Public Class [Global]
                 count += 1
             End If
         Next
-        For loop1 As Integer = 0 To 9
-            SetMRU(loop1, values(loop1))
+        For slot As Integer = 0 To 9
+            SetMRU(slot, values(slot))
         Next
     End Sub
 

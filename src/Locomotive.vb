@@ -145,16 +145,16 @@ Public Class Locomotive
             Dim dx As Double = d.X - a.X
             Dim dy As Double = d.Y - a.Y
             Dim angle As Double = Math.Atan2(dy, dx)
-            Dim angle45 As Double = angle - (Math.PI / 2)
-            Dim angle135 As Double = angle + (Math.PI / 2)
+            Dim angleMinus90 As Double = angle - (Math.PI / 2)
+            Dim anglePlus90 As Double = angle + (Math.PI / 2)
             Dim radius As Double = Width()
             ' The nose tip sits on the front track point. c and e are its shoulders, 45° back from
             ' the nose.
             Dim b As Point = a
-            Dim c As New Point(a.X + (z * Math.Cos(angle45 + (Math.PI / 4))), a.Y + (z * Math.Sin(angle45 + (Math.PI / 4))))
-            Dim e As New Point(a.X + (z * Math.Cos(angle135 - (Math.PI / 4))), a.Y + (z * Math.Sin(angle135 - (Math.PI / 4))))
-            Dim f As New Point(d.X + (radius * Math.Cos(angle45)), d.Y + (radius * Math.Sin(angle45)))
-            Dim h As New Point(d.X + (radius * Math.Cos(angle135)), d.Y + (radius * Math.Sin(angle135)))
+            Dim c As New Point(a.X + (z * Math.Cos(angleMinus90 + (Math.PI / 4))), a.Y + (z * Math.Sin(angleMinus90 + (Math.PI / 4))))
+            Dim e As New Point(a.X + (z * Math.Cos(anglePlus90 - (Math.PI / 4))), a.Y + (z * Math.Sin(anglePlus90 - (Math.PI / 4))))
+            Dim f As New Point(d.X + (radius * Math.Cos(angleMinus90)), d.Y + (radius * Math.Sin(angleMinus90)))
+            Dim h As New Point(d.X + (radius * Math.Cos(anglePlus90)), d.Y + (radius * Math.Sin(anglePlus90)))
             Dim p() As Point = {b, c, f, h, e}
             g.FillPolygon(GetFillBrush(), p)
             g.DrawPolygon(Pens.White, p)

@@ -239,7 +239,7 @@ Public Class LocomotiveDevice
     Public Overrides Sub UpdateDataLink()
 
         Dim data As Integer
-        Dim index As Integer
+        Dim speedStep As Integer
 
         If Not [Global].DataLink.IsConnected Then Exit Sub
 
@@ -275,29 +275,29 @@ Public Class LocomotiveDevice
         'update forward/reverse and speed/lights
 
         Dim canUpdate As Boolean = False
-        Dim hasOverride As Boolean
-        Dim firstSpeedChange As Boolean = False
+        Dim featuresChanged As Boolean
+        Dim directionChanged As Boolean = False
 
         ' A direction change forces a send even when the speed step is the same.
         If mActualDirection <> mTargetDirection Then
             canUpdate = True
-            firstSpeedChange = True
+            directionChanged = True
         End If
 
         If mActualVelocity <> mTargetVelocity Then
 
             ' CInt rounds to nearest with halves to even, so 2.5 gives step 2 and 2.6 gives 3. A
             ' command goes out only when the rounded step changes, not on every small filter move.
-            index = CInt(mTargetVelocity)
+            speedStep = CInt(mTargetVelocity)
 
-            If index < 0 Then
-                index = 0
-            ElseIf index > 14 Then
-                index = 14
+            If speedStep < 0 Then
+                speedStep = 0
+            ElseIf speedStep > 14 Then
+                speedStep = 14
             End If
 
-            If index <> mSetpoint Then
-                mSetpoint = index
+            If speedStep <> mSetpoint Then
+                mSetpoint = speedStep
                 canUpdate = True
             End If
 
@@ -320,7 +320,7 @@ Public Class LocomotiveDevice
 
             End If
 
-            If firstSpeedChange Then
+            If directionChanged Then
                 ' On a direction change, byte 15 goes first and the setpoint follows only if above
                 ' zero. Lights add 16, so step 5 with lights on sends 21, and the largest byte is
                 ' 15 + 16 = 31, a direction change with the lights on.
@@ -336,14 +336,14 @@ Public Class LocomotiveDevice
 
         'update remote features
 
-        hasOverride = False
+        featuresChanged = False
 
-        If mActualF1 <> mTargetF1 Then hasOverride = True
-        If mActualF2 <> mTargetF2 Then hasOverride = True
-        If mActualF3 <> mTargetF3 Then hasOverride = True
-        If mActualF4 <> mTargetF4 Then hasOverride = True
+        If mActualF1 <> mTargetF1 Then featuresChanged = True
+        If mActualF2 <> mTargetF2 Then featuresChanged = True
+        If mActualF3 <> mTargetF3 Then featuresChanged = True
+        If mActualF4 <> mTargetF4 Then featuresChanged = True
 
-        If hasOverride Then
+        If featuresChanged Then
 
             If DebugDataLinkVerbose Then
                 Console.WriteLine("F1 {0} F2 {1} F3 {2} F4 {3}", mTargetF1, mTargetF2, mTargetF3, mTargetF4)

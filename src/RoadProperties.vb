@@ -30,11 +30,11 @@ Partial Public Class RoadProperties
             End If
             Return value
         End Get
-        Set(ByVal Map As Byte)
-            CheckBoxRedCar.Checked = ((Map And 1) <> 0)
-            CheckBoxGreenCar.Checked = ((Map And 2) <> 0)
-            CheckBoxBlueCar.Checked = ((Map And 4) <> 0)
-            CheckBoxGrayCar.Checked = ((Map And 8) <> 0)
+        Set(ByVal value As Byte)
+            CheckBoxRedCar.Checked = ((value And 1) <> 0)
+            CheckBoxGreenCar.Checked = ((value And 2) <> 0)
+            CheckBoxBlueCar.Checked = ((value And 4) <> 0)
+            CheckBoxGrayCar.Checked = ((value And 8) <> 0)
         End Set
     End Property
 

@@ -486,18 +486,18 @@ Public Class TileMap
         If (Not ValidTileCoordinate(a)) Then Return
 
         ' get tile
-        Dim n As Tile = mTile(a.X, a.Y)
+        Dim tile As Tile = mTile(a.X, a.Y)
         ' At most one accessory per tile; later calls on the same tile are ignored.
-        If (n.Accessory Is Nothing) Then
-            Dim o As AccessoryDevice = New AccessoryDevice
-            o.X = a.X
-            o.Y = a.Y
+        If (tile.Accessory Is Nothing) Then
+            Dim accessory As AccessoryDevice = New AccessoryDevice
+            accessory.X = a.X
+            accessory.Y = a.Y
 
             ' find next free address
-            o.Address = [Global].Layout.DeviceList.AccessoryDeviceList.FindUnusedAddress()
+            accessory.Address = [Global].Layout.DeviceList.AccessoryDeviceList.FindUnusedAddress()
 
-            n.Accessory = o
-            [Global].Layout.DeviceList.AccessoryDeviceList.Add(o)
+            tile.Accessory = accessory
+            [Global].Layout.DeviceList.AccessoryDeviceList.Add(accessory)
 
             ' make dirty
             [Global].Layout.Dirty = True
@@ -839,18 +839,18 @@ Public Class TileMap
         If mCleanSnapshot > mRunningSnapshot Then mCleanSnapshot = -1
 
         ' serialize
-        Dim tmp As String = Serialization
+        Dim snapshot As String = Serialization
 
         ' previous snapshot exists - compare
         If mCurrentSnapshot > 0 Then
-            Dim prevstate As String = CType(mUndoStack.Item(mCurrentSnapshot), String)
-            If (String.Compare(prevstate, tmp) = 0) Then
+            Dim previousSnapshot As String = CType(mUndoStack.Item(mCurrentSnapshot), String)
+            If (String.Compare(previousSnapshot, snapshot) = 0) Then
                 Return
             End If
         End If
 
         ' store new snapshot onto top of stack
-        mUndoStack.Add(tmp)
+        mUndoStack.Add(snapshot)
 
         ' if we have too many snapshots, then remove the oldest
         Do While mUndoStack.Count > 20

@@ -362,36 +362,36 @@ Public Class TileMapView
                 If sheet IsNot Nothing Then sheet.Dispose()
             Next
 
-            mTrackTiles = LoadBitmap2("square_TrackTiles.png", mTileWidth * 8, mTileHeight * 5, True)
+            mTrackTiles = LoadScaledBitmap("square_TrackTiles.png", mTileWidth * 8, mTileHeight * 5, True)
 
             ' Nearest-neighbour scaling copies source pixels without blending them.
-            mGrassTiles = LoadBitmap2("square_GrassTiles.png", mTileDX * 4, mTileDY * 4, False)
-            mGrassTransitionTiles = LoadBitmap2("square_GrassTransitionTiles.png", mTileDX * 4, mTileDY * 4, False)
+            mGrassTiles = LoadScaledBitmap("square_GrassTiles.png", mTileDX * 4, mTileDY * 4, False)
+            mGrassTransitionTiles = LoadScaledBitmap("square_GrassTransitionTiles.png", mTileDX * 4, mTileDY * 4, False)
 
-            mWaterTiles = LoadBitmap2("square_WaterTiles.png", mTileDX * 4, mTileDY * 4, False)
-            mDeepWaterTiles = LoadBitmap2("square_DeepWaterTiles.png", mTileDX * 4, mTileDY * 4, False)
-            mWaterTransitionTiles = LoadBitmap2("square_WaterTransitionTiles.png", mTileDX * 4, mTileDY * 4, False)
+            mWaterTiles = LoadScaledBitmap("square_WaterTiles.png", mTileDX * 4, mTileDY * 4, False)
+            mDeepWaterTiles = LoadScaledBitmap("square_DeepWaterTiles.png", mTileDX * 4, mTileDY * 4, False)
+            mWaterTransitionTiles = LoadScaledBitmap("square_WaterTransitionTiles.png", mTileDX * 4, mTileDY * 4, False)
 
-            mRoadTiles = LoadBitmap2("square_RoadTiles.png", mTileDX * 4, mTileDY * 4, True)
+            mRoadTiles = LoadScaledBitmap("square_RoadTiles.png", mTileDX * 4, mTileDY * 4, True)
 
-            mCarsRedTiles = LoadBitmap2("square_CarsRed.png", mTileDX * 4, mTileDY * 4, True)
-            mCarsGreenTiles = LoadBitmap2("square_CarsGreen.png", mTileDX * 4, mTileDY * 4, True)
-            mCarsBlueTiles = LoadBitmap2("square_CarsBlue.png", mTileDX * 4, mTileDY * 4, True)
-            mCarsGrayTiles = LoadBitmap2("square_CarsGray.png", mTileDX * 4, mTileDY * 4, True)
+            mCarsRedTiles = LoadScaledBitmap("square_CarsRed.png", mTileDX * 4, mTileDY * 4, True)
+            mCarsGreenTiles = LoadScaledBitmap("square_CarsGreen.png", mTileDX * 4, mTileDY * 4, True)
+            mCarsBlueTiles = LoadScaledBitmap("square_CarsBlue.png", mTileDX * 4, mTileDY * 4, True)
+            mCarsGrayTiles = LoadScaledBitmap("square_CarsGray.png", mTileDX * 4, mTileDY * 4, True)
 
-            mTreeTiles = LoadBitmap2("square_TreeTiles.png", mTileWidth * 4, mTileHeight * 4, False)
-            mTreeTransitionTiles = LoadBitmap2("square_TreeTransitionTiles.png", mTileWidth * 4, mTileHeight * 4, False)
+            mTreeTiles = LoadScaledBitmap("square_TreeTiles.png", mTileWidth * 4, mTileHeight * 4, False)
+            mTreeTransitionTiles = LoadScaledBitmap("square_TreeTransitionTiles.png", mTileWidth * 4, mTileHeight * 4, False)
 
             ' The building sheet is 4 columns by 8 rows, indices 0..31.
-            mBuildingTiles = LoadBitmap2("square_BuildingTiles.png", mTileDX * 4, mTileDY * 32 / 4, True)
+            mBuildingTiles = LoadScaledBitmap("square_BuildingTiles.png", mTileDX * 4, mTileDY * 32 / 4, True)
 
-            Dim file_font_size As Integer
+            Dim fontSize As Integer
             ' Zoom 2 gives a 14 point font. mLabelMargin centres one line of text vertically in a
             ' tile.
-            file_font_size = mTileZoom * 6 + 2
+            fontSize = mTileZoom * 6 + 2
             Dim g As Graphics = Graphics.FromImage(mGrassTiles)
             If mLabelFont IsNot Nothing Then mLabelFont.Dispose()
-            mLabelFont = New Font("Arial", file_font_size)
+            mLabelFont = New Font("Arial", fontSize)
             Dim sizef As SizeF = g.MeasureString("X", mLabelFont)
             g.Dispose()
             mLabelMargin = (mTileDY - sizef.Height) / 2
@@ -564,7 +564,7 @@ Public Class TileMapView
         Return target
     End Function
 
-    Public Function LoadBitmap2(ByVal name As String, ByVal w As Integer, ByVal h As Integer, ByVal hq As Boolean) As Bitmap
+    Public Function LoadScaledBitmap(ByVal name As String, ByVal w As Integer, ByVal h As Integer, ByVal hq As Boolean) As Bitmap
         Dim stream As Stream
         Dim g As Graphics
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
@@ -752,10 +752,10 @@ Public Class TileMapView
         Dim b As SolidBrush
         Dim f As Font
 
-        Dim file_font_size As Integer
+        Dim fontSize As Integer
         ' Zoom 2 gives an 8 point font and a 2 px pad, the box centred on (x, y).
-        file_font_size = mTileZoom * 2 + 4
-        f = New Font("Arial", file_font_size)
+        fontSize = mTileZoom * 2 + 4
+        f = New Font("Arial", fontSize)
 
         Dim p As SizeF
 

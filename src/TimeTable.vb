@@ -319,11 +319,11 @@ Public Class TimeTableEvent
     Dim anEvent As TimeTableEvent = CType(obj, TimeTableEvent)
     ' Times compare as text, so this order matches time order only when all times use the same
     ' zero-padded hh:mm:ss form.
-    Dim mValue As Integer = Time.CompareTo(anEvent.Time)
-    If mValue = 0 Then
-      mValue = Description.CompareTo(anEvent.Description)
+    Dim result As Integer = Time.CompareTo(anEvent.Time)
+    If result = 0 Then
+      result = Description.CompareTo(anEvent.Description)
     End If
-    Return mValue
+    Return result
   End Function
 
   ''' <summary>

@@ -80,11 +80,11 @@ Public Class TimeTableEventProperties
 	End Sub
 
 	Private Sub OnEditCommand()
-		Dim cmd_index As Integer = mCommands.SelectedIndex
-		If cmd_index >= 0 Then
-			mCommandListClone.Item(cmd_index).OnProperties()
+		Dim index As Integer = mCommands.SelectedIndex
+		If index >= 0 Then
+			mCommandListClone.Item(index).OnProperties()
 			'Refresh listbox
-			mCommandListClone.Item(cmd_index) = mCommandListClone.Item(cmd_index)
+			mCommandListClone.Item(index) = mCommandListClone.Item(index)
 		End If
 	End Sub
 

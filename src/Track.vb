@@ -44,7 +44,7 @@ Public MustInherit Class Track
     ''' This is the tile height over the tile width, times 0.75 / sin 60°. With square tiles that is
     ''' 0.75 / 0.866, about 0.866.
     ''' </summary>
-    Protected ReadOnly Property mYScale() As Double
+    Protected ReadOnly Property YScale() As Double
         Get
             'define an oblong
             Return TileMapView.mTileDY * 0.75 / (Math.Sin(Math.PI / 3) * TileMapView.mTileDX)
