@@ -141,7 +141,7 @@ Public Class LiveUpdate
     Private Sub EnterLocatedState()
         HideAll()
 
-        LabelLatestVersion.Text = "TrainTrekLS-" + m_latestVersion.GetVersionString + " (" + m_latestVersion.FileSize.ToString + " bytes)"
+        LabelLatestVersion.Text = PRODUCT_NAME + "-" + m_latestVersion.GetVersionString + " (" + m_latestVersion.FileSize.ToString + " bytes)"
 
         PanelLocated.Visible = True
 
@@ -460,7 +460,7 @@ Public Class LiveUpdate
             KillThread()
 
             ' create backup file name
-            Dim BACKUP_NAME As String = "TrainTrekLS-" + m_currentVersion.GetVersionString + ".exe"
+            Dim BACKUP_NAME As String = PRODUCT_NAME + "-" + m_currentVersion.GetVersionString + ".exe"
 
             ' delete backup file name (if it exists)
             Try

@@ -124,7 +124,7 @@ NextDevice:
         Dim [module] As Integer
         For Each device In List
             ' Addresses 1..16 map to module 1, and 17..32 map to module 2.
-            [module] = (device.Address - 1) \ 16 + 1
+            [module] = (device.Address - 1) \ MAX_SOCKET_NUMBER + 1
             If [module] < 1 Or [module] > MAX_MODULE_NUMBER Then GoTo NextDevice
             mModuleActive([module]) = True
 NextDevice:
@@ -157,7 +157,7 @@ NextModule:
         Dim bit As Integer
         Dim mask As Integer
         For Each device In List
-            [module] = (device.Address - 1) \ 16 + 1
+            [module] = (device.Address - 1) \ MAX_SOCKET_NUMBER + 1
             If [module] < 1 Or [module] > MAX_MODULE_NUMBER Then GoTo NextDevice
             ' The bit runs 1..16 within a module. The mask puts bit 1 at &H8000 and bit 16 at &H1;
             ' for example, address 20 is module 2, bit 4, mask &H1000.

@@ -190,9 +190,7 @@ Public Class TileMap
         Dim x As Integer
         Dim y As Integer
         For x = 0 To mWidth
-            ' This loop and the similar ones below bound y by mWidth; they cover the array only
-            ' because width and height are both 256.
-            For y = 0 To mWidth
+            For y = 0 To mHeight
                 mTile(x, y).Randomize()
             Next y
         Next x
@@ -710,7 +708,7 @@ Public Class TileMap
             Dim x As Integer
             Dim y As Integer
             For x = 0 To mWidth
-                For y = 0 To mWidth
+                For y = 0 To mHeight
                     ' add buildings to 'scenery' list before serializing
                     Dim b As Building = mTile(x, y).mBuilding
                     If Not (b Is Nothing) Then
@@ -791,7 +789,7 @@ Public Class TileMap
             ' Every tile and the layout are emptied before deserializing, so a throwing
             ' Deserialize leaves an empty map; callers restore state themselves, as LoadFile does.
             For x = 0 To mWidth
-                For y = 0 To mWidth
+                For y = 0 To mHeight
                     mTile(x, y).Clear()
                 Next y
             Next x
@@ -816,7 +814,7 @@ Public Class TileMap
             Dim i As Integer
             Dim j As Integer
             For i = 0 To mWidth
-                For j = 0 To mWidth
+                For j = 0 To mHeight
                     Dim l As Label = mTile(i, j).Label
                     If Not (l Is Nothing) Then [Global].Layout.LabelList.Add(l)
                 Next j
@@ -895,7 +893,7 @@ Public Class TileMap
         Dim x As Integer
         Dim y As Integer
         For x = 0 To mWidth
-            For y = 0 To mWidth
+            For y = 0 To mHeight
                 mTile(x, y).Clear()
             Next y
         Next x
@@ -998,7 +996,7 @@ Public Class TileMap
         Dim x As Integer
         Dim y As Integer
         For x = 0 To mWidth
-            For y = 0 To mWidth
+            For y = 0 To mHeight
                 mTile(x, y) = New Tile(x, y)
             Next y
         Next x
@@ -1008,7 +1006,7 @@ Public Class TileMap
         Dim x As Integer
         Dim y As Integer
         For x = 0 To mWidth
-            For y = 0 To mWidth
+            For y = 0 To mHeight
                 mTile(x, y) = Nothing
             Next y
         Next x

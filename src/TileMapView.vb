@@ -383,7 +383,7 @@ Public Class TileMapView
             mTreeTransitionTiles = LoadScaledBitmap("square_TreeTransitionTiles.png", mTileWidth * 4, mTileHeight * 4, False)
 
             ' The building sheet is 4 columns by 8 rows, indices 0..31.
-            mBuildingTiles = LoadScaledBitmap("square_BuildingTiles.png", mTileDX * 4, mTileDY * 32 / 4, True)
+            mBuildingTiles = LoadScaledBitmap("square_BuildingTiles.png", mTileDX * 4, mTileDY * Building.MAX_INDEX / 4, True)
 
             Dim fontSize As Integer
             ' Zoom 2 gives a 14 point font. mLabelMargin centres one line of text vertically in a
