@@ -940,19 +940,18 @@ Public Class TileMapView
     End Sub
 
     Public Sub Print(ByVal g As Graphics, ByVal r As Rectangle)
-        Dim ratio_a As Double
-        Dim ratio_b As Double
-        Dim tmp_z As Double
-        Dim z As Double = mTileZoom
+        Dim ratioA As Double
+        Dim ratioB As Double
+        Dim printZoom As Double
+        Dim oldZoom As Double = mTileZoom
         Dim minX, minY, maxX, maxY As Integer
         Dim x0, y0, x1, y1 As Integer
         Dim dx, dy As Integer
         Dim hh, ww As Double
-        Dim save_bitmap As Bitmap
-        Dim save_graphics As Graphics
-        Dim save_rectangle As Rectangle
-        Dim save_map_rectangle As Rectangle
-        Dim save_transform As Drawing2D.Matrix
+        Dim bitmap As Bitmap
+        Dim bitmapGraphics As Graphics
+        Dim mapRectangle As Rectangle
+        Dim transform As Drawing2D.Matrix
 
         minX = mTileMap.MinX
         minY = mTileMap.MinY
@@ -975,15 +974,15 @@ Public Class TileMapView
         ww = r.Width
         hh = r.Height
 
-        ratio_a = hh / dy
-        ratio_b = ww / dx
+        ratioA = hh / dy
+        ratioB = ww / dx
 
-        tmp_z = ratio_a
-        If (ratio_a > ratio_b) Then tmp_z = ratio_b
-        If (tmp_z < 0.5) Then tmp_z = 0.5
-        If (tmp_z > 3.0) Then tmp_z = 3.0
+        printZoom = ratioA
+        If (ratioA > ratioB) Then printZoom = ratioB
+        If (printZoom < 0.5) Then printZoom = 0.5
+        If (printZoom > 3.0) Then printZoom = 3.0
 
-        Me.Zoom = tmp_z
+        Me.Zoom = printZoom
 
         x0 = (minX - 1) * mTileDX
         y0 = (minY - 1) * mTileDY
@@ -996,42 +995,40 @@ Public Class TileMapView
         dx = x1 - x0
         dy = y1 - y0
 
-        ratio_a = dx / dy
-        ratio_b = r.Width / r.Height
+        ratioA = dx / dy
+        ratioB = r.Width / r.Height
 
         ' Shrinks one side of r so the image keeps the map's aspect ratio; in the example the 1000
         ' by 500 px map makes the height 700 * (1000 / 700) / 2 = 500.
-        If (ratio_a > ratio_b) Then
-            r.Height = r.Height * ratio_b / ratio_a
+        If (ratioA > ratioB) Then
+            r.Height = r.Height * ratioB / ratioA
         Else
-            r.Width = r.Width * ratio_a / ratio_b
+            r.Width = r.Width * ratioA / ratioB
         End If
 
-        save_bitmap = New Bitmap(dx, dy)
-        save_graphics = Graphics.FromImage(save_bitmap)
+        bitmap = New Bitmap(dx, dy)
+        bitmapGraphics = Graphics.FromImage(bitmap)
 
-        save_rectangle = r
-
-        save_map_rectangle = save_rectangle
-        save_map_rectangle.X = x0
-        save_map_rectangle.Y = y0
-        save_map_rectangle.Width = dx
-        save_map_rectangle.Height = dy
+        mapRectangle = r
+        mapRectangle.X = x0
+        mapRectangle.Y = y0
+        mapRectangle.Width = dx
+        mapRectangle.Height = dy
 
         ' Puts bounds corner (x0, y0) at the bitmap origin so DrawMap gets plain buffer
         ' coordinates.
-        save_transform = New Drawing2D.Matrix(1, 0, 0, 1, 0 - x0, 0 - y0)
-        save_graphics.Transform = save_transform
+        transform = New Drawing2D.Matrix(1, 0, 0, 1, 0 - x0, 0 - y0)
+        bitmapGraphics.Transform = transform
 
-        Me.DrawMap(save_graphics, save_map_rectangle)
+        Me.DrawMap(bitmapGraphics, mapRectangle)
 
-        g.DrawImage(save_bitmap, r)
+        g.DrawImage(bitmap, r)
         g.DrawRectangle(Pens.Black, r)
-        save_graphics.Dispose()
-        save_bitmap.Dispose()
+        bitmapGraphics.Dispose()
+        bitmap.Dispose()
 
         ' Restoring the zoom reloads every sheet and relays out the view.
-        Me.Zoom = z
+        Me.Zoom = oldZoom
     End Sub
 
     ' Summary
